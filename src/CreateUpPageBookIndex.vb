@@ -321,7 +321,7 @@ Public Class CreateUpPageBookIndex
             Dim Result As Integer = CreateIndexXmlRoot()
             Result = LoadBrideliaINIFile()
             DeFXml = New DefinitionXML()
-            DeFXml.d = New IO.FileInfo(HotLinkConfig.PLDefinitionXML)
+            DeFXml.DefinitionFileInfo = New IO.FileInfo(HotLinkConfig.PLDefinitionXML)
             Result = DeFXml.LoadDefinitionFile()
             Select Case Result
                 Case Is > -2

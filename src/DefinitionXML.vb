@@ -42,7 +42,7 @@ Public Class DefinitionXML
     ''' Must be set before LoadDefinitionFile is called. While it is Nothing, loading returns -4 and
     ''' reads nothing.
     ''' </summary>
-    Public Property d() As IO.FileInfo
+    Public Property DefinitionFileInfo() As IO.FileInfo
         Get
             Return DF
         End Get

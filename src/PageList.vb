@@ -21,7 +21,7 @@ Public Class PageList
         wPageList.length = 0
     End Sub
 
-    Property c As PageItemList
+    Property PageCollection As PageItemList
         Get
             Return wPageList
         End Get

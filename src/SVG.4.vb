@@ -175,7 +175,7 @@ Err_Handler:
                     WLen = (WL * 1.3) / 2
                     WHlen = textTag.FontSize * 0.9
             End Select
-            WL = Len(textTag.NodeValue) * Math.Abs(textTag.FontSize) * 0.5
+            WL = Len(textTag.NodeValue) * Math.Abs(CDbl(textTag.FontSize)) * 0.5
             WX = textTag.matrix(4) + (WL * 0.5)
             ' The centre is raised by a quarter of the font size because an SVG text y is its
             ' baseline.
@@ -183,8 +183,8 @@ Err_Handler:
         Else
             ' For labels of 3 characters or fewer, both products are equal, so rx is just the text
             ' width. An empty value gives rx 0.
-            WL = Len(textTag.NodeValue) * textTag.FontSize * Math.Abs(textTag.matrix(0)) * 0.5
-            WH = Len(textTag.NodeValue) * Math.Abs(textTag.matrix(0)) * textTag.FontSize * 0.5
+            WL = Len(textTag.NodeValue) * textTag.FontSize * Math.Abs(CDbl(textTag.matrix(0))) * 0.5
+            WH = Len(textTag.NodeValue) * Math.Abs(CDbl(textTag.matrix(0))) * textTag.FontSize * 0.5
             Select Case WL
                 Case Is < WH
                     Select Case Len(textTag.NodeValue)
@@ -216,8 +216,8 @@ Err_Handler:
                             WLen = WL
                     End Select
             End Select
-            WHlen = textTag.FontSize * Math.Abs(textTag.matrix(3)) * 0.9
-            WL = Len(textTag.NodeValue) * textTag.FontSize * Math.Abs(textTag.matrix(0)) * 0.5
+            WHlen = textTag.FontSize * Math.Abs(CDbl(textTag.matrix(3))) * 0.9
+            WL = Len(textTag.NodeValue) * textTag.FontSize * Math.Abs(CDbl(textTag.matrix(0))) * 0.5
             WX = textTag.matrix(4) + (WL * 0.5)
             WY = textTag.matrix(5) - ((textTag.matrix(3) * (textTag.FontSize * 0.5)) * 0.5)
         End If

@@ -560,11 +560,11 @@ Partial Public Class SVG
 
             c = 0
             For Each wRec As String In wRecs
-                If InStr(wRec, My.Application.Info.DirectoryPath & "\svg10.dtd") > 0 Then
-                    wRec = Replace(wRec, My.Application.Info.DirectoryPath & "\svg10.dtd", Svg10DtdUrl)
+                If InStr(wRec, System.Windows.Forms.Application.CommonAppDataPath & "\svg10.dtd") > 0 Then
+                    wRec = Replace(wRec, System.Windows.Forms.Application.CommonAppDataPath & "\svg10.dtd", Svg10DtdUrl)
                 End If
-                If InStr(wRec, My.Application.Info.DirectoryPath & "\svg11.dtd") > 0 Then
-                    wRec = Replace(wRec, My.Application.Info.DirectoryPath & "\svg11.dtd", Svg11DtdUrl)
+                If InStr(wRec, System.Windows.Forms.Application.CommonAppDataPath & "\svg11.dtd") > 0 Then
+                    wRec = Replace(wRec, System.Windows.Forms.Application.CommonAppDataPath & "\svg11.dtd", Svg11DtdUrl)
                 End If
                 ReDim Preserve wwRec(c)
                 wwRec(c) = wRec

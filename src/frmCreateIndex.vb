@@ -286,7 +286,7 @@ Public Class frmCreateIndex
             Dim ret As Integer
 
             DeFXml = New DefinitionXML
-            DeFXml.d = New FileInfo(HotLinkConfig.PLDefinitionXML)
+            DeFXml.DefinitionFileInfo = New FileInfo(HotLinkConfig.PLDefinitionXML)
             ret = DeFXml.LoadDefinitionFile()
             Select Case ret
                 ' LoadDefinitionFile results are handled as follows. Zero or above is fine. -1

@@ -561,7 +561,7 @@ Public Class frmCreateJALVOTECBooks
         Dim ivRc As Integer
         Try
             DeFXml = New DefinitionXML
-            DeFXml.DefinitionFI = New FileInfo(HotLinkConfig.PLDefinitionXML)
+            DeFXml.DefinitionFileInfo = New FileInfo(HotLinkConfig.PLDefinitionXML)
             ivRc = DeFXml.LoadDefinitionFile()
             Select Case ivRc
                 Case Is > -1

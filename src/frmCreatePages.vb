@@ -331,7 +331,7 @@ Public Class frmCreatePages
 
         Try
             DeFXml = New DefinitionXML
-            DeFXml.d = New System.IO.FileInfo(HotLinkConfig.PLDefinitionXML)
+            DeFXml.DefinitionFileInfo = New System.IO.FileInfo(HotLinkConfig.PLDefinitionXML)
             wresult = DeFXml.LoadDefinitionFile()
 
             Select Case wresult

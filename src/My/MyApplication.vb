@@ -1,6 +1,6 @@
 Namespace My
     Partial Class MyApplication
-        Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs)
+        Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
             Dim cnt As Integer = 0
             Dim ilstInd As Integer = 0
             Dim ilstCnt As Integer = 0
