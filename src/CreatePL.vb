@@ -2508,13 +2508,13 @@ returnErr:
                                 HLConfig.MargeRangeY = wStr(5).Trim
                             End If
                         Case 6
-                            HLConfig.DelimiterCharacters = wStr(5)
+                            HLConfig.DelimiterCharacters = wStr(6)
                         Case 7
-                            HLConfig.OKCharacters = wStr(6)
+                            HLConfig.OKCharacters = wStr(7)
                         Case 8
-                            HLConfig.NGCharacters = wStr(7)
+                            HLConfig.NGCharacters = wStr(8)
                         Case 9
-                            HLConfig.DefaultCRMode = wStr(8)
+                            HLConfig.DefaultCRMode = wStr(9)
                     End Select
                 End If
                 ' Minimum and maximum length are set only as a pair of digit-only numbers with min

@@ -272,7 +272,7 @@ Public Class CreateUpPageBookIndex
                 '* Version 1.5.2～ re compatibility 2011/11/03
                 If ilst IsNot Nothing Then
                     If ilst.Length > 0 Then
-                        If PLObj.SvgFileInfo IsNot Nothing Then
+                        If PLObj.SvgFileInfo IsNot Nothing AndAlso i < PLObj.SvgFileInfo.Length Then
                             PageInf = IndexDoc.CreateElement(IllustSRCtag)
                             ChildText = IndexDoc.CreateTextNode(PLObj.SvgFileInfo(i).SvgFileName.FullName)
                             PageInf.AppendChild(ChildText)

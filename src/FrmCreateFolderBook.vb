@@ -344,6 +344,7 @@ Public Class FrmCreateFolderBook
         Try
             Dim result As Integer
             Dim count As Integer
+            RegDateAndTime = DateTime.Now
             result = AddHeaderMessages()
             If Folders = True Then
                 'ﾌｫﾙﾀﾞ内の複数ブック生成
@@ -523,10 +524,15 @@ Public Class FrmCreateFolderBook
             Next
 
             ' The index is built only if at least one page was created.
+            If OtherPL = True AndAlso Not HotLinkConfig.MultiPublisher Then
+                result = wPageIndex.ClearWorkTable()
+                result = wPageIndex.AddPageInfoTableForFolderBook()
+            End If
             If OtherPL = True Then
                 Dim wI As CreateIndex
                 wI = New CreateIndex
                 wI.FolderBook = True
+                wI.BookPublisher = True
                 wI.IndexFileInfo = IndexFile
                 wI.RegDate = RegDateAndTime
                 wI.DefnitionXml = DeFXml
@@ -573,6 +579,7 @@ Public Class FrmCreateFolderBook
                 If SearchListFile IsNot Nothing Then
                     If SearchListFile.Exists = True Then
                         wI.SearchItemListFI = SearchListFile
+                        wI.CheckSearchInfo = True
                     End If
                 End If
                 result = wI.CreateIndexXml

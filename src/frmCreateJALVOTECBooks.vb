@@ -1048,7 +1048,7 @@ Public Class frmCreateJALVOTECBooks
                             ReDim Preserve LLFI(LLIx)
                             LLFI(LLIx) = lPLFI
                             LLIx = LLIx + 1
-                        Case "SN"
+                        Case "SN", "OPTION"
                             ReDim Preserve SNFI(SNIx)
                             SNFI(SNIx) = lPLFI
                             SNIx = SNIx + 1
@@ -1216,6 +1216,7 @@ Public Class frmCreateJALVOTECBooks
 
             ' 実行時の時間に設定　ローカル時間
             RegDateTime = DateTime.Now
+            RegDateAndTime = RegDateTime
 
 
             ' 本体ブック目次
@@ -1614,9 +1615,10 @@ Public Class frmCreateJALVOTECBooks
                 If record = 0 Then   ' ヘッダー行なので次へ
                 Else
                     Sp = lRecord.Split(ControlChars.Tab)
-                    ' Widens the row to 15 elements so that column indexes up to 14 exist. The
-                    ' added elements are Nothing, not empty strings.
+                    ' Widens the row to 15 elements so that column indexes up to 14 exist. Added
+                    ' elements are empty strings, so short rows can be read like full ones.
                     ReDim Preserve Sp(14)
+                    Sp = Array.ConvertAll(Sp, Function(s) If(s, ""))
 
                     If Sp(1).Trim.Length > 0 Then
                         PageGrpNode = IndexDoc.CreateElement(PageGrpTag)
@@ -1807,6 +1809,7 @@ Public Class frmCreateJALVOTECBooks
                     Else
                         Sp = Text.Split(ControlChars.Tab)
                         ReDim Preserve Sp(14)
+                        Sp = Array.ConvertAll(Sp, Function(s) If(s, ""))
                         If Sp(3).Trim.Length > 0 Then
                             PageGrpNode = IndexDoc.CreateElement(PageGrpTag)
                             attribX = IndexDoc.CreateNode(XmlNodeType.Attribute, IDAtr, Nothing)
@@ -1892,7 +1895,7 @@ Public Class frmCreateJALVOTECBooks
                                     LinkParts.AppendChild(IDBook)
 
                                     IDPage = IndexDoc.CreateElement(IDPAGETag)
-                                    NodeText = IndexDoc.CreateTextNode(Sp(5).Trim & "_1")
+                                    NodeText = IndexDoc.CreateTextNode(Sp(3).Trim & "_1")
                                     IDPage.AppendChild(NodeText)
                                     LinkParts.AppendChild(IDPage)
 
@@ -1954,7 +1957,7 @@ Public Class frmCreateJALVOTECBooks
                                         LinkParts.AppendChild(IDBook)
 
                                         IDPage = IndexDoc.CreateElement(IDPAGETag)
-                                        NodeText = IndexDoc.CreateTextNode(Sp(5).Trim & "_" & Ix.ToString)
+                                        NodeText = IndexDoc.CreateTextNode(Sp(3).Trim & "_" & Ix.ToString)
                                         IDPage.AppendChild(NodeText)
                                         LinkParts.AppendChild(IDPage)
 
@@ -1993,6 +1996,7 @@ Public Class frmCreateJALVOTECBooks
                     Else
                         Sp = Text.Split(ControlChars.Tab)
                         ReDim Preserve Sp(14)
+                        Sp = Array.ConvertAll(Sp, Function(s) If(s, ""))
 
                         If Sp(0).Trim.Length > 0 Then
                             ' A chapter is appended to the document only when the next chapter row

@@ -261,7 +261,7 @@ Public Class frmCreatePages
         Dim wresult As Integer
 
         Try
-            wresult = HotLinkConfig.CheckPLFolderExists()
+            wresult = HotLinkConfig.CheckbookFolderExists()
 
             Select Case wresult
                 Case 0                                      '正常

@@ -5,7 +5,7 @@ Imports System.ComponentModel
 Partial Public Class frmHotLinkSet
     Inherits System.Windows.Forms.Form
 
-    Private Sub frmHotLinkSet_Load(sender As Object, e As EventArgs)
+    Private Sub frmHotLinkSet_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim i As Integer
         Dim n As Integer
 

@@ -266,6 +266,8 @@ errPrc:
             .CallOutColor = Me.LabelSetCallOutColor.BackColor
             Dim wCnt As Integer
             Dim i As Integer
+            ' Reset first, as for SWFFolderList, so that an empty list box saves an empty list.
+            ReDim .IllustFolderList(0)
             wCnt = 0
             ' i and wCnt advance together, so each folder lands at the same index as in the list
             ' box.
@@ -340,11 +342,6 @@ errPrc:
                 .NoUpdatePage = True
             Else
                 .NoUpdatePage = False
-            End If
-            If Me.CheckBoxNoUpdatePage.Checked Then
-                .NoParts = True
-            Else
-                .NoParts = False
             End If
             If Me.CheckBoxInsertMODFile.Checked Then
                 .InsertMODFile = True

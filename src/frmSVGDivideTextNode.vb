@@ -163,9 +163,9 @@ Public Class frmSVGDivideTextNode
 
         Try
 
-            ' This replaces HotLinkConfig with a new instance read from the settings file. Text
-            ' box edits reach it only after the Close button has written them back, so values such
-            ' as UseLocalDTD come from the file, not the screen.
+            ' This replaces HotLinkConfig with a new instance read from the settings file, so values
+            ' such as UseLocalDTD come from the file. The delimiters typed on the screen are handed
+            ' on to it below; the Close button writes them back to the file.
             wErrNumber = LoadBrideliaINIFile() '設定ファイルを読む
             ' LoadBrideliaINIFile has already shown its own message, so leave without another one.
             If wErrNumber <> 0 Then
@@ -180,6 +180,7 @@ Public Class frmSVGDivideTextNode
             wSVGOutDir = TextBoxSVGOutDir.Text.Trim
             wLogDir = TextBoxDivideTextNodeLogDir.Text.Trim
             wDivdeString = TextBoxDivideTextNodeStrings.Text.Trim
+            HotLinkConfig.DivideTextNodeStrings = wDivdeString
             ' Checks run in order: input folder, output folder, log folder, delimiter. The first
             ' failure shows a message and leaves before the log box is cleared or any file is
             ' touched.
