@@ -18,7 +18,10 @@ Public Module Harness
         Dim dir As String = Path.Combine(Path.GetTempPath(), "belroTroTest_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         basPublisher.BrideliaINIFile = Path.Combine(dir, "bridelia.ini")
-        File.WriteAllText(basPublisher.BrideliaINIFile, "")
+        ' The defaults that the first start writes.
+        Dim defaults As New HotLinkConfiguration
+        defaults.INIFileName = basPublisher.BrideliaINIFile
+        defaults.UpdateINIFile()
         Messages.Clear()
         Handlers.Clear()
         Answer = DialogResult.No
