@@ -112,7 +112,7 @@ Public Class CreatePagesTests
         c.UpdateINIFile()
         Dim f As New frmCreatePages
         f.Show()
-        f.ButtonCreatePages.PerformClick()
+        Press(f.ButtonCreatePages)
         Assert.True(WaitFor(Function() Messages.Count > 0, 10))
         Assert.Equal(Res.AP_BookFolderNotDefined & Res.AP_PleaseCheck, Messages(0))
         f.Close()

@@ -36,6 +36,11 @@ Public Module Harness
         Handlers(GetType(T)) = action
     End Sub
 
+    ''' <summary>Clicks a button as the user does, also on a tab page that is not in front.</summary>
+    Public Sub Press(button As Button)
+        GetType(Button).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(button, {EventArgs.Empty})
+    End Sub
+
     Public Function Config() As HotLinkConfiguration
         Dim c As New HotLinkConfiguration
         c.INIFileName = basPublisher.BrideliaINIFile

@@ -15,14 +15,14 @@ Public Class StartTests
                 d.TextBoxUserCode.Text = "AB12CD34"
                 d.TextBoxUserName.Text = "Tester"
                 d.TextBoxCompanyName.Text = "Example"
-                d.ButtonOK.PerformClick()
+                Press(d.ButtonOK)
                 WaitFor(Function() Messages.Count > 0, 10)
                 refused = Messages.Last
                 Assert.True(d.Visible)
                 d.TextBoxUserCode.Text = "short"
-                d.ButtonOK.PerformClick()
+                Press(d.ButtonOK)
                 WaitFor(Function() Messages.Count > 1, 10)
-                d.ButtonCancel.PerformClick()
+                Press(d.ButtonCancel)
             End Sub)
         File.Delete(basPublisher.BrideliaINIFile)
         Dim main As New frmMain
@@ -49,7 +49,7 @@ Public Class StartTests
         about.Show()
         Assert.Equal(Res.frmAboutLabelUserName & "山田", about.LabelUserName.Text)
         Assert.Equal(Res.frmAboutLabelUserCompanyName & "部品出版", about.LabelUserCompanyName.Text)
-        about.OKButton.PerformClick()
+        Press(about.OKButton)
         Assert.True(about.IsDisposed)
     End Sub
 
@@ -59,6 +59,23 @@ Public Class StartTests
             For Each filter As String In {Res.frmHotLink_022, Res.frmHotLink_030, Res.frmHotLink_032}
                 dlg.Filter = filter
             Next
+        End Using
+    End Sub
+End Class
+
+Public Class BatchStartTests
+
+    <Fact>
+    Public Sub DashSRunsCreatePagesWithoutAWindowAndEnds()
+        Dim dir As String = NewWorkFolder()
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "belroTro.exe")
+        Dim start As New Diagnostics.ProcessStartInfo("mono", """" & exe & """ -s -x " & Path.Combine(dir, "none.xml") & " -p " & dir & " -b " & dir) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(start)
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            Assert.True(p.WaitForExit(60000))
+            Assert.Contains("ﾍﾟｰｼﾞ作成", output)
+            Assert.EndsWith("ｺﾏﾝﾄﾞﾗｲﾝ終了", output.TrimEnd)
         End Using
     End Sub
 End Class
