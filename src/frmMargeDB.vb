@@ -12,9 +12,9 @@ Public Class frmMargeDB
     Private ErrMsgs As ErrMessages
     Private Function GetConnectionString_WorkDB(wDb As String) As String
         ' Every name gets the bridelia_ prefix and targets the SQLEXPRESS instance on the configured
-        ' computer with Windows authentication. A wDb of "old" opens bridelia_old.
+        ' computer with the INI's SQL Server login. A wDb of "old" opens bridelia_old.
         Return ("Data Source=" & Me.HotLinkConfig.ComputerName & "\SQLEXPRESS;Database=" & "bridelia_" & wDb _
-                & ";Integrated Security=SSPI;")
+                & ";User ID=" & Me.HotLinkConfig.SQLServerLoginID & ";Password=" & Me.HotLinkConfig.SQLServerPassword & ";")
     End Function
 
     ''' <summary>

@@ -5,7 +5,7 @@ Public Module JobData
 
     Public Const Definition As String =
         "<?xml version=""1.0"" encoding=""utf-8""?><brideliaDefinition>" &
-        "<BOOKDEF><ITEM>BOOK_ID</ITEM><ITEM>JA_TITLE</ITEM></BOOKDEF>" &
+        "<BOOKDEF><ITEM>BOOK</ITEM><ITEM>JA_TITLE</ITEM></BOOKDEF>" &
         "<PAGEDEF><ITEM>PAGE</ITEM><ITEM>JA_TITLE</ITEM><ITEM>EN_TITLE</ITEM></PAGEDEF>" &
         "<PARTSDEF><ITEM>Item</ITEM><ITEM>PNum</ITEM><ITEM>JA_NAME</ITEM></PARTSDEF></brideliaDefinition>"
 
