@@ -7,7 +7,8 @@ Public Module JobData
         "<?xml version=""1.0"" encoding=""utf-8""?><brideliaDefinition>" &
         "<BOOKDEF><ITEM>BOOK</ITEM><ITEM>JA_TITLE</ITEM></BOOKDEF>" &
         "<PAGEDEF><ITEM>PAGE</ITEM><ITEM>JA_TITLE</ITEM><ITEM>EN_TITLE</ITEM></PAGEDEF>" &
-        "<PARTSDEF><ITEM>Item</ITEM><ITEM>PNum</ITEM><ITEM>JA_NAME</ITEM></PARTSDEF></brideliaDefinition>"
+        "<PARTSDEF><ITEM>Item</ITEM><ITEM>PNum</ITEM><ITEM>JA_NAME</ITEM></PARTSDEF>" &
+        "<SEARCHDEF><ITEM>FR_SERIAL</ITEM><ITEM>TO_SERIAL</ITEM></SEARCHDEF></brideliaDefinition>"
 
     ''' <summary>An SVG 1.0 illustration with one callout text per label, placed by matrix.</summary>
     Public Sub WriteSvg(path As String, ParamArray labels As String())
