@@ -14,14 +14,11 @@ Module IniProfile
             Dim inSection As Boolean = False
             For Each line As String In File.ReadAllLines(lpFileName, Encoding.Default)
                 Dim t As String = line.Trim
-                If t.StartsWith("[") AndAlso t.EndsWith("]") Then
-                    inSection = String.Equals(t.Substring(1, t.Length - 2).Trim, lpAppName, StringComparison.OrdinalIgnoreCase)
-                ElseIf inSection AndAlso t.Contains("=") Then
-                    Dim eq As Integer = t.IndexOf("="c)
-                    If String.Equals(t.Substring(0, eq).Trim, lpKeyName, StringComparison.OrdinalIgnoreCase) Then
-                        value = t.Substring(eq + 1).Trim
-                        Exit For
-                    End If
+                If IsSection(t) Then
+                    inSection = IsSection(t, lpAppName)
+                ElseIf inSection AndAlso IsKey(t, lpKeyName) Then
+                    value = t.Substring(t.IndexOf("="c) + 1).Trim
+                    Exit For
                 End If
             Next
         End If
@@ -30,6 +27,17 @@ Module IniProfile
         lpReturnedString.Length = 0
         lpReturnedString.Append(value)
         Return value.Length
+    End Function
+
+    ''' <summary>True for a trimmed "[section]" line; with a name, only for that section, in any case.</summary>
+    Private Function IsSection(line As String, Optional name As String = Nothing) As Boolean
+        If Not (line.StartsWith("[") AndAlso line.EndsWith("]")) Then Return False
+        Return name Is Nothing OrElse String.Equals(line.Substring(1, line.Length - 2).Trim, name, StringComparison.OrdinalIgnoreCase)
+    End Function
+
+    ''' <summary>True for a trimmed "key=value" line of the named key, in any case.</summary>
+    Private Function IsKey(line As String, name As String) As Boolean
+        Return line.Contains("=") AndAlso String.Equals(line.Substring(0, line.IndexOf("="c)).Trim, name, StringComparison.OrdinalIgnoreCase)
     End Function
 
     Public Function WritePrivateProfileString(ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
@@ -41,15 +49,15 @@ Module IniProfile
             Dim keyAt As Integer = -1
             For i As Integer = 0 To lines.Count - 1
                 Dim t As String = lines(i).Trim
-                If t.StartsWith("[") AndAlso t.EndsWith("]") Then
+                If IsSection(t) Then
                     If sectionAt >= 0 Then Exit For
-                    If String.Equals(t.Substring(1, t.Length - 2).Trim, lpAppName, StringComparison.OrdinalIgnoreCase) Then
+                    If IsSection(t, lpAppName) Then
                         sectionAt = i
                         insertAt = i + 1
                     End If
                 ElseIf sectionAt >= 0 Then
                     If t.Length > 0 Then insertAt = i + 1
-                    If t.Contains("=") AndAlso String.Equals(t.Substring(0, t.IndexOf("="c)).Trim, lpKeyName, StringComparison.OrdinalIgnoreCase) Then
+                    If IsKey(t, lpKeyName) Then
                         keyAt = i
                         Exit For
                     End If

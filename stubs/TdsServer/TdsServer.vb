@@ -101,7 +101,7 @@ Module TdsServer
                 Select Case type
                     Case &H12 : Send(PreLoginReply())
                     Case &H10 : If Not Login(message) Then Return
-                    Case &H1 : Send(Execute(Encoding.Unicode.GetString(message, SkipHeaders(message), message.Length - SkipHeaders(message)), Nothing, False))
+                    Case &H1 : Send(Execute(Encoding.Unicode.GetString(message.AsSpan(SkipHeaders(message))), Nothing, False))
                     Case &H3 : Send(Rpc(message))
                     Case &H6 : Send(Done(&HFD, &H20, 0))
                     Case Else : Send(ErrorReply(50000, 16, "unsupported request " & type, False))
