@@ -3,17 +3,16 @@
 ' Mono splits Arguments by shell rules, which drops the backslash in "<folder>\Error.txt"; where the
 ' path given does not exist, the file whose path has a separator put back at one place is shown.
 Imports System.IO
+Imports System.Linq
 Imports System.Text
 
 Module Notepad
     Function Main(args As String()) As Integer
-        Dim path As String = String.Join(" ", args)
-        For i As Integer = 1 To path.Length - 1
-            If File.Exists(path) Then Exit For
-            If File.Exists(path.Insert(i, "/")) Then path = path.Insert(i, "/")
-        Next
-        If args.Length = 0 OrElse Not File.Exists(path) Then
-            Console.Error.WriteLine("Notepad: no such file: " & String.Join(" ", args))
+        Dim given As String = String.Join(" ", args)
+        Dim withSeparator = Enumerable.Range(1, Math.Max(given.Length - 1, 0)).Select(Function(i) given.Insert(i, "/"))
+        Dim path As String = {given}.Concat(withSeparator).FirstOrDefault(AddressOf File.Exists)
+        If path Is Nothing Then
+            Console.Error.WriteLine("Notepad: no such file: " & given)
             Return 1
         End If
         Console.WriteLine("==== " & path & " ====")
