@@ -99,7 +99,7 @@ Public Class AccessCategorys
 
                     Case Else
 
-                        ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_INILoadError & My.Resources.AP_ProcessStop & My.Resources.AP_C & Err.Description(BrideliaINIRetCode))
+                        ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_INILoadError & My.Resources.AP_ProcessStop & My.Resources.AP_C & CStr(BrideliaINIRetCode))
                         RtnCd = BrideliaINIRetCode
 
                 End Select
@@ -127,9 +127,11 @@ Public Class AccessCategorys
         Try
             xDF.Load(strDefinitionFile)
         Catch e As System.IO.FileNotFoundException
-            MsgBox("")
+            MsgBox(e.Message)
+            intErr = Err.Number
         Catch e As System.Xml.XmlException
-            MsgBox("")
+            MsgBox(e.Message)
+            intErr = Err.Number
         End Try
 
         Return intErr
