@@ -131,6 +131,9 @@ Public Class CreateFolderBookIndex
             End If
             'インデックスファイルをフォルダーに格納
             rc = SaveIndexBook()
+            If rc <> 0 Then
+                Return -1
+            End If
         Catch ex As Exception
             Return -1
         End Try
@@ -158,7 +161,7 @@ Public Class CreateFolderBookIndex
                         ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_ININotDefined & My.Resources.AP_ProcessStop)
                         Return -2
                     Case Else
-                        ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_INILoadError & My.Resources.AP_ProcessStop & My.Resources.AP_C & Err.Description(llObc))
+                        ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_INILoadError & My.Resources.AP_ProcessStop & My.Resources.AP_C & llObc.ToString)
                         Return llObc
                 End Select
             End If
@@ -174,11 +177,11 @@ Public Class CreateFolderBookIndex
         Try
             xDF.Load(strDefinitionFile)
         Catch ex As FileNotFoundException
-            MsgBox("")
-
+            MsgBox(ex.Message)
+            rc = -1
         Catch ex As XmlException
-            MsgBox("")
-
+            MsgBox(ex.Message)
+            rc = -1
         End Try
         Return rc
     End Function
@@ -520,6 +523,7 @@ Public Class CreateFolderBookIndex
                 Else
                     If intr = 1 Then
                         ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_NotDefinedFirstPageInIndex & My.Resources.AP_ProcessStop)
+                        Return -1
                     End If
                     ' An empty line ends the page records; lines after it are not read.
                     Exit For
@@ -635,6 +639,7 @@ Public Class CreateFolderBookIndex
                 newNode = IndexDoc.CreateElement(ChapTag)
                 'set ID attribute
                 If dRow Is Nothing Then
+                    newNode.SetAttribute(IDAtr, cValue)
                     newNode2 = AddChapElementToIndexDocmentElementNoUpdatePage(newNode, cValue)
                     IndexDoc.DocumentElement.AppendChild(newNode2)
                     ErrMsgs.Add(My.Resources.AP_Info & My.Resources.AP_C & My.Resources.AP_PageIDNothingInDB & My.Resources.AP_PageID & My.Resources.AP_C & cValue)
@@ -667,7 +672,7 @@ Public Class CreateFolderBookIndex
 
     ''' <summary>
     ''' Copies page row columns from SCol on into child elements named by PageDefitems. A column
-    ''' holding Nothing is skipped, but the item position still advances.
+    ''' holding Nothing or DBNull is skipped, but the item position still advances.
     ''' </summary>
     Private Function AddChapElementToIndexDocmentElement(ByVal wEl As Xml.XmlElement, ByVal dRow As DataRow) As Xml.XmlElement
         Dim i, ii As Integer
@@ -680,7 +685,7 @@ Public Class CreateFolderBookIndex
             End If
             ii = 0
             For i = SCol To (SCol + DefXml.PageDefitems.Length - 1)
-                If Not dRow.ItemArray(i) Is Nothing Then
+                If Not dRow.ItemArray(i) Is Nothing AndAlso Not IsDBNull(dRow.ItemArray(i)) Then
                     Dim PageEl As XmlElement = IndexDoc.CreateElement(DefXml.PageDefitems(ii))
                     Dim TextNode As XmlText = IndexDoc.CreateTextNode(CType(dRow.ItemArray(i), String))
                     PageEl.AppendChild(TextNode)
@@ -801,7 +806,7 @@ Public Class CreateFolderBookIndex
                 Return Nothing
             End If
             ii = 0
-            For i = SCol To (DefXml.PageDefitems.Length - 1)
+            For i = SCol To (SCol + DefXml.PageDefitems.Length - 1)
                 Dim PageEl As Xml.XmlNode = IndexDoc.CreateNode(System.Xml.XmlNodeType.Element, "", DefXml.PageDefitems(ii), "")
                 Dim TextNode As XmlText = IndexDoc.CreateTextNode(drow.ItemArray(i))
                 PageEl.AppendChild(TextNode)
@@ -829,7 +834,7 @@ Public Class CreateFolderBookIndex
             End If
             Dim j As Integer
             Dim ii As Integer = 0
-            For j = SCol To (DefXml.PageDefitems.Length - 1)
+            For j = SCol To (SCol + DefXml.PageDefitems.Length - 1)
                 Dim el As Xml.XmlNode = IndexDoc.CreateNode(System.Xml.XmlNodeType.Element, "", DefXml.PageDefitems(ii), "")
                 Dim TextNode As XmlText = IndexDoc.CreateTextNode(drow.ItemArray(j))
                 el.AppendChild(TextNode)
@@ -844,7 +849,7 @@ Public Class CreateFolderBookIndex
                 PageEl.Attributes.SetNamedItem(newAttr)
 
                 ii = 0
-                For j = SCol + 1 To (DefXml.PageDefitems.Length - 1)
+                For j = SCol To (SCol + DefXml.PageDefitems.Length - 1)
                     Dim el As Xml.XmlNode = IndexDoc.CreateNode(System.Xml.XmlNodeType.Element, "", DefXml.PageDefitems(ii), "")
                     Dim TextNode As XmlText = IndexDoc.CreateTextNode(CType(drow.ItemArray(j), String))
                     el.AppendChild(TextNode)
@@ -861,7 +866,7 @@ Public Class CreateFolderBookIndex
                     PageEl.Attributes.SetNamedItem(newAttr)
 
                     ii = 0
-                    For j = SCol + 1 To (DefXml.PageDefitems.Length - 1)
+                    For j = SCol To (SCol + DefXml.PageDefitems.Length - 1)
                         Dim el As Xml.XmlNode = IndexDoc.CreateNode(System.Xml.XmlNodeType.Element, "", DefXml.PageDefitems(ii), "")
                         Dim TextNode As XmlText
                         If dT.Rows.Count > 1 Then
@@ -1109,7 +1114,9 @@ Public Class CreateFolderBookIndex
             Dim sqlDa As New SqlDataAdapter
             Dim sqlCmd As SqlCommand
             sqlDa.TableMappings.Add("Table", "IL")
-            brideliaDbConn.Open()
+            If brideliaDbConn.State <> ConnectionState.Open Then
+                brideliaDbConn.Open()
+            End If
             If wBookPublisher Then
                 sqlCmd = New SqlCommand("SELECT * FROM WILLUSTINFO WHERE WILLUSTINFO.PAGEID=@PAGEID AND WILLUSTINFO.PDATE=@PDATE ORDER BY WILLUSTINFO.ILLUSTID", brideliaDbConn)
 
@@ -1119,9 +1126,8 @@ Public Class CreateFolderBookIndex
             End If
             sqlCmd.Parameters.AddWithValue("@PAGEID", If(wPageID, ""))
             ' The date is sent as text to the second, so a stored PDATE must equal it at that
-            ' precision to match. In a custom format, "/" becomes the current culture's date
-            ' separator.
-            sqlCmd.Parameters.AddWithValue("@PDATE", wDate.ToString("yyyy/MM/dd HH:mm:ss"))
+            ' precision to match. The invariant culture keeps "/" and ":" as written.
+            sqlCmd.Parameters.AddWithValue("@PDATE", wDate.ToString("yyyy/MM/dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             sqlCmd.CommandType = CommandType.Text
             sqlDa.SelectCommand = sqlCmd
             Dim dset As New DataSet("IL")
