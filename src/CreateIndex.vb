@@ -290,7 +290,7 @@ Public Class CreateIndex
                         Me.ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + My.Resources.AP_ININotDefined + My.Resources.AP_ProcessStop)
                         Return -2
                     Case Else
-                        Me.ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + My.Resources.AP_INILoadError + My.Resources.AP_ProcessStop + My.Resources.AP_C + Err.Description(result))
+                        Me.ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + My.Resources.AP_INILoadError + My.Resources.AP_ProcessStop + My.Resources.AP_C + result.ToString)
                         Return result
                 End Select
             Else
@@ -309,20 +309,22 @@ Public Class CreateIndex
     ''' The definition xml file loaded to xml document.
     ''' </summary>
     ''' <param name="strDefinitionFile">Definition XML File(string)</param>
-    ''' <returns>Returns 0.</returns>
+    ''' <returns>0, or -1 when the file is missing or not valid XML.</returns>
     ''' <remarks>Loads: Definition XML (brideliaDefinition Root and BookDef,PageDef,PartsDef Element)</remarks>
     Public Function LoadDefinitionFile(ByVal strDefinitionFile As String) As Integer      ' Definiton file is loaded with filename supplied.
-        ' Loads into xDF only. Element building reads the DefnitionXml property instead. The
-        ' result is always 0, and a load failure only raises a message box.
+        ' Loads into xDF only. Element building reads the DefnitionXml property instead. A load
+        ' failure shows its message and returns -1.
         Dim retValue As Integer = 0
         xDF = New XmlDocument
 
         Try
             xDF.Load(strDefinitionFile)
         Catch ex As System.IO.FileNotFoundException
-            MsgBox("")
+            MsgBox(ex.Message)
+            retValue = -1
         Catch ex As System.Xml.XmlException
-            MsgBox("")
+            MsgBox(ex.Message)
+            retValue = -1
         End Try
         Return retValue
 
@@ -370,6 +372,10 @@ Public Class CreateIndex
                 If Me.wBookPublisher = False Then
                     If Not Me.HotLinkConfig.MultiPublisher Then
                         retValue = AddBookInfoTable()
+                        If retValue <> 0 Then
+                            Me.ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + BITable + My.Resources.AP_ProcessStop)
+                            Return -1
+                        End If
                     End If
                 End If
                 '(6)_106_searchitems用InfoXMLファイルの作成(AddSearchItemElements())
@@ -1761,10 +1767,10 @@ Public Class CreateIndex
                 sqlCmd = New SqlCommand("SELECT * FROM ILLUSTINFO WHERE ILLUSTINFO.PAGEID=@PAGEID AND ILLUSTINFO.PDATE=@PDATE ORDER BY ILLUSTINFO.ILLUSTID", sqlConnection)
             End If
             sqlCmd.Parameters.AddWithValue("@PAGEID", If(wPageID, ""))
-            ' In a .NET custom format "/" and ":" are replaced by the current culture's
-            ' separators, so the PDATE text depends on the machine culture. Fractional seconds are
+            ' With the invariant culture "/" and ":" are kept as written, so the PDATE text does
+            ' not depend on the machine culture. Fractional seconds are
             ' not sent.
-            sqlCmd.Parameters.AddWithValue("@PDATE", wDate.ToString("yyyy/MM/dd HH:mm:ss"))
+            sqlCmd.Parameters.AddWithValue("@PDATE", wDate.ToString("yyyy/MM/dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             sqlCmd.CommandType = CommandType.Text
             sqldadapter.SelectCommand = sqlCmd
             Dim dSet As New DataSet("IL")
@@ -1809,7 +1815,7 @@ Public Class CreateIndex
             ' Page row columns from 3 onward map one-to-one, in order, onto PageDefitems. A row
             ' with fewer columns than 3 plus the item count throws, and Nothing is returned.
             For iCou = 3 To 3 + DefXml.PageDefitems.Length - 1
-                If Not dRow.ItemArray(iCou) Is Nothing Then
+                If Not dRow.ItemArray(iCou) Is Nothing AndAlso Not IsDBNull(dRow.ItemArray(iCou)) Then
                     tmpEL = IndexDoc.CreateElement(DefXml.PageDefitems(jCou))
                     tmpText = IndexDoc.CreateTextNode(dRow.ItemArray(iCou))
                     tmpEL.AppendChild(tmpText)
@@ -2405,10 +2411,13 @@ Public Class CreateIndex
                 Me.ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + My.Resources.AP_NotConnectDB + My.Resources.AP_ProcessStop)
                 Return -1
             End Try
-            tmpcmd = New SqlCommand(s, sqlConn)
-            tmpcmd.Parameters.AddRange(wParams.ToArray())
-            tmpcmd.ExecuteNonQuery()
-            brideliaDbConnection.CloseConnection()
+            Try
+                tmpcmd = New SqlCommand(s, sqlConn)
+                tmpcmd.Parameters.AddRange(wParams.ToArray())
+                tmpcmd.ExecuteNonQuery()
+            Finally
+                brideliaDbConnection.CloseConnection()
+            End Try
         Catch
             Return -1
         End Try
