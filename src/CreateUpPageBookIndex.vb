@@ -112,12 +112,16 @@ Public Class CreateUpPageBookIndex
             If BookDI IsNot Nothing Then
                 If BookDI.Exists Then
                     Dim xWriter As New XmlTextWriter(BookDI.FullName & "\index.xml", System.Text.Encoding.UTF8)
-                    xWriter.Formatting = Formatting.Indented
-                    xWriter.Indentation = 4
-                    IndexDoc.Save(xWriter)
-                    xWriter.Close()
+                    Try
+                        xWriter.Formatting = Formatting.Indented
+                        xWriter.Indentation = 4
+                        IndexDoc.Save(xWriter)
+                    Finally
+                        xWriter.Close()
+                    End Try
                     Return 0
                 End If
+                Return -1
             Else
                 Return -2
             End If
@@ -205,9 +209,12 @@ Public Class CreateUpPageBookIndex
             Dim pID As String = ""
             PageGrp = IndexDoc.CreateElement(PageGrpTag)
             Dim i, j, ImaxCnt As Integer
+            If PL.Length < DeFXml.PageDefitems.Length Then
+                ReDim Preserve PL(DeFXml.PageDefitems.Length - 1)   ' pdf illust is absent
+            End If
             For i = 0 To DeFXml.PageDefitems.Length - 1
                 If DeFXml.PageDefitems(i) = PageTag Then
-                    If PL(i).Trim.Length > 0 Then
+                    If Trim(PL(i)).Length > 0 Then
                         PageGrp.SetAttribute(IDAtr, PL(i))
                         pID = PL(i)
                     Else
@@ -217,7 +224,7 @@ Public Class CreateUpPageBookIndex
                     End If
                     Continue For    ' skip IDAtr 
                 End If
-                If InStr(DeFXml.PageDefitems(i), "_TITLE") > 0 And PL(i).Trim.Length = 0 Then
+                If InStr(DeFXml.PageDefitems(i), "_TITLE") > 0 And Trim(PL(i)).Length = 0 Then
                     ErrMsgs.Add(My.Resources.AP_Warning & My.Resources.AP_C & _
                             Mid(DeFXml.PageDefitems(i), 1, 2) & My.Resources.AP_TitleNone & _
                             My.Resources.AP_PageID & My.Resources.AP_C & pID)
@@ -238,9 +245,6 @@ Public Class CreateUpPageBookIndex
                 Else
                     ImaxCnt = 1
                 End If
-            End If
-            If PL.Length < DeFXml.PageDefitems.Length Then
-                ReDim Preserve PL(DeFXml.PageDefitems.Length - 1)   ' pdf illust is absent
             End If
             For i = 0 To ImaxCnt - 1        ' ImaxCnt = ilst.Length
                 Page = IndexDoc.CreateElement(PageTag)
@@ -318,8 +322,11 @@ Public Class CreateUpPageBookIndex
         '*******************************************************************************
         Try
             IndexDoc = New XmlDocument
-            Dim Result As Integer = CreateIndexXmlRoot()
-            Result = LoadBrideliaINIFile()
+            Dim Result As Integer = LoadBrideliaINIFile()
+            If Result <> 0 Then
+                Return -1
+            End If
+            Result = CreateIndexXmlRoot()
             DeFXml = New DefinitionXML()
             DeFXml.DefinitionFileInfo = New IO.FileInfo(HotLinkConfig.PLDefinitionXML)
             Result = DeFXml.LoadDefinitionFile()
@@ -368,21 +375,25 @@ Public Class CreateUpPageBookIndex
                             My.Resources.AP_DBConnectError & My.Resources.AP_ProcessStop)
                 Return -1
             End Try
-            For i = 0 To qStrPGinf.Length - 1
-                cmd = New SqlCommand(qStrPGinf(i), Cnct)
-                cmd.ExecuteNonQuery()
-            Next
-            If qStrILLinf IsNot Nothing Then
-                If qStrILLinf.Length > 0 Then
-                    For i = 0 To qStrILLinf.Length - 1
-                        cmd = New SqlCommand(qStrILLinf(i), Cnct)
-                        cmd.ExecuteNonQuery()
-                    Next
+            Try
+                For i = 0 To qStrPGinf.Length - 1
+                    cmd = New SqlCommand(qStrPGinf(i), Cnct)
+                    cmd.ExecuteNonQuery()
+                Next
+                If qStrILLinf IsNot Nothing Then
+                    If qStrILLinf.Length > 0 Then
+                        For i = 0 To qStrILLinf.Length - 1
+                            cmd = New SqlCommand(qStrILLinf(i), Cnct)
+                            cmd.ExecuteNonQuery()
+                        Next
+                    End If
                 End If
-            End If
 
-            DbObj.CloseConnection()
+            Finally
+                DbObj.CloseConnection()
+            End Try
         Catch ex As Exception
+            Return -1
         End Try
     End Function
 
@@ -413,7 +424,7 @@ Public Class CreateUpPageBookIndex
             For Each pageG In pageL
                 PGID = ReplaceApostrophe(pageG.GetAttribute(IDAtr))
                 PGINFtable = "(PAGEID,PDATE"
-                PGIensoh = "VALUES('" & PGID & "','" & RegDateTime & "'"
+                PGIensoh = "VALUES('" & PGID & "','" & RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 Dim PCnt As Integer = 1
                 DfNode = pageG.ChildNodes
                 For Each DfT In DeFXml.PageDefitems
@@ -499,7 +510,7 @@ Public Class CreateUpPageBookIndex
                     If IllustName.Trim.Length > 0 Then      ' Var 2.4.1 illust none page skip 2015/03/04
                         ReDim Preserve ILLUstquery(cnt)
                         ILLUstquery(cnt) = "INSERT INTO ILLUSTINFO (PAGEID,PDATE,ILLUSTID,ILLUSTNAME,ILLUSTSRC,ILLUSTSIZE) " & _
-                                           "VALUES('" & PageID & "','" & RegDateTime & "','" & ReplaceApostrophe(IllustID) & "','" & _
+                                           "VALUES('" & PageID & "','" & RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & ReplaceApostrophe(IllustID) & "','" & _
                                             ReplaceApostrophe(IllustName) & "','" & _
                                             ReplaceApostrophe(IllustSRC) & "','" & ReplaceApostrophe(IllustSize) & "')"
                         cnt += 1
@@ -539,21 +550,25 @@ Public Class CreateUpPageBookIndex
                             My.Resources.AP_DBConnectError & My.Resources.AP_ProcessStop)
                 Return -1
             End Try
-            For i = 0 To qStrPGinf.Length - 1
-                cmd = New SqlCommand(qStrPGinf(i), Cnct)
-                cmd.ExecuteNonQuery()
-            Next
-            If qStrILLinf IsNot Nothing Then
-                If qStrILLinf.Length > 0 Then
-                    For i = 0 To qStrILLinf.Length - 1
-                        cmd = New SqlCommand(qStrILLinf(i), Cnct)
-                        cmd.ExecuteNonQuery()
-                    Next
+            Try
+                For i = 0 To qStrPGinf.Length - 1
+                    cmd = New SqlCommand(qStrPGinf(i), Cnct)
+                    cmd.ExecuteNonQuery()
+                Next
+                If qStrILLinf IsNot Nothing Then
+                    If qStrILLinf.Length > 0 Then
+                        For i = 0 To qStrILLinf.Length - 1
+                            cmd = New SqlCommand(qStrILLinf(i), Cnct)
+                            cmd.ExecuteNonQuery()
+                        Next
+                    End If
                 End If
-            End If
 
-            DbObj.CloseConnection()
+            Finally
+                DbObj.CloseConnection()
+            End Try
         Catch ex As Exception
+            Return -1
         End Try
     End Function
 
@@ -583,7 +598,7 @@ Public Class CreateUpPageBookIndex
             For Each pageG In pageL
                 PGID = ReplaceApostrophe(pageG.GetAttribute(IDAtr))
                 PGINFtable = "(PAGEID,PDATE"
-                PGIensoh = "VALUES('" & PGID & "','" & RegDateTime & "'"
+                PGIensoh = "VALUES('" & PGID & "','" & RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 Dim PCnt As Integer = 1
                 DfNode = pageG.ChildNodes
                 For Each DfT In DeFXml.PageDefitems
@@ -656,7 +671,7 @@ Public Class CreateUpPageBookIndex
                     If IllustName.Trim.Length > 0 Then
                         ReDim Preserve ILLUstquery(cnt)
                         ILLUstquery(cnt) = "INSERT INTO WILLUSTINFO (PAGEID,PDATE,ILLUSTID,ILLUSTNAME,ILLUSTSRC,ILLUSTSIZE) " & _
-                                           "VALUES('" & PageID & "','" & RegDateTime & "','" & ReplaceApostrophe(IllustID) & "','" & _
+                                           "VALUES('" & PageID & "','" & RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & ReplaceApostrophe(IllustID) & "','" & _
                                             ReplaceApostrophe(IllustName) & "','" & _
                                             ReplaceApostrophe(IllustSRC) & "','" & ReplaceApostrophe(IllustSize) & "')"
                         cnt += 1
@@ -691,11 +706,14 @@ Public Class CreateUpPageBookIndex
                             My.Resources.AP_DBConnectError & My.Resources.AP_ProcessStop)
                 Return -1
             End Try
-            cmd = New SqlCommand(PGINFklr, Cnct)
-            cmd.ExecuteNonQuery()
-            cmd = New SqlCommand(ILLklr, Cnct)
-            cmd.ExecuteNonQuery()
-            DbObj.CloseConnection()
+            Try
+                cmd = New SqlCommand(PGINFklr, Cnct)
+                cmd.ExecuteNonQuery()
+                cmd = New SqlCommand(ILLklr, Cnct)
+                cmd.ExecuteNonQuery()
+            Finally
+                DbObj.CloseConnection()
+            End Try
             Return (0)
         Catch ex As Exception
             Return -1
