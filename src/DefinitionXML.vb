@@ -197,6 +197,7 @@ Public Class DefinitionXML
         On Error GoTo ERROREXIT
         Dim r As Integer = 0
         BookItemCnt = 0
+        BookDFI = Nothing
         'xmlÆâ¤Î³Æ¹àÌÜÃÍ¤ò¼èÆÀ
         Dim eList As XmlNodeList = xDF.DocumentElement.ChildNodes
         Dim WorkItem As XmlNode
@@ -207,7 +208,7 @@ Public Class DefinitionXML
                 '¥è¥ê¾ÚÄêµÁ¥¢¥¤¥Æ¥àÂ°À­¤¬¤¢¤ë
                 If WorkItem.HasChildNodes Then
                     '»ÈÍÑ³Î¼ÂÀßÄê¡¦³Æ¼ï¿äÄê
-                    Dim tmpcnt As Integer = 0
+                    Dim tmpcnt As Integer = BookItemCnt
                     With BookDefItems
                         '¹àÌÜ¤Î²Ã»»¤ÈÉ®ÅÙÍÞÀ©¤Î¤¿¤áFor EachÎã³°½èÍý¤Ç²¦¤ó¤À½èÍý¤Ë¼ÂÁõ¾õ¤Ï¹¹¿·
                         For Each i As XmlNode In WorkItem.ChildNodes
@@ -251,6 +252,7 @@ ERROREXIT:
         On Error GoTo ERROREXIT
         Dim r As Integer = 0
         PageItemCnt = 0
+        PageDFI = Nothing
         'xmlÆâ¤Î³Æ¹àÌÜÃÍ¤ò¼èÆÀ
         Dim eList As XmlNodeList = xDF.DocumentElement.ChildNodes
         Dim WorkItem As XmlNode
@@ -259,7 +261,7 @@ ERROREXIT:
                 '¥è¥ê¾ÚÄêµÁ¥¢¥¤¥Æ¥àÂ°À­¤¬¤¢¤ë
                 If WorkItem.HasChildNodes Then
                     '»ÈÍÑ³Î¼ÂÀßÄê¡¦³Æ¼ï¿äÄê
-                    Dim tmpcnt As Integer = 0
+                    Dim tmpcnt As Integer = PageItemCnt
                     With PageDefitems
                         '¹àÌÜ¤Î²Ã»»¤ÈÉ®ÅÙÍÞÀ©¤Î¤¿¤áFor EachÎã³°½èÍý¤Ç²¦¤ó¤À½èÍý¤Ë¼ÂÁõ¾õ¤Ï¹¹¿·
                         For Each i As XmlNode In WorkItem.ChildNodes
@@ -298,6 +300,7 @@ ERROREXIT:
         On Error GoTo ERROREXIT
         Dim r As Integer = 0
         SearchItemCnt = 0
+        SearchDFI = Nothing
         'xmlÆâ¤Î³Æ¹àÌÜÃÍ¤ò¼èÆÀ
         Dim eList As XmlNodeList = xDF.DocumentElement.ChildNodes
         Dim WorkItem As XmlNode
@@ -306,7 +309,7 @@ ERROREXIT:
                 '¥è¥ê¾ÚÄêµÁ¥¢¥¤¥Æ¥àÂ°À­¤¬¤¢¤ë
                 If WorkItem.HasChildNodes Then
                     '»ÈÍÑ³Î¼ÂÀßÄê¡¦³Æ¼ï¿äÄê
-                    Dim tmpcnt As Integer = 0
+                    Dim tmpcnt As Integer = SearchItemCnt
                     With SearchDefItems
                         '¹àÌÜ¤Î²Ã»»¤ÈÉ®ÅÙÍÞÀ©¤Î¤¿¤áFor EachÎã³°½èÍý¤Ç²¦¤ó¤À½èÍý¤Ë¼ÂÁõ¾õ¤Ï¹¹¿·
                         For Each i As XmlNode In WorkItem.ChildNodes
@@ -346,6 +349,7 @@ ERROREXIT:
         On Error GoTo ERROREXIT
         Dim r As Integer = 0
         PartsItemCnt = 0
+        PartsDFI = Nothing
         'xmlÆâ¤Î³Æ¹àÌÜÃÍ¤ò¼èÆÀ
         Dim eList As XmlNodeList = xDF.DocumentElement.ChildNodes
         Dim WorkItem As XmlNode
@@ -354,7 +358,7 @@ ERROREXIT:
                 '¥è¥ê¾ÚÄêµÁ¥¢¥¤¥Æ¥àÂ°À­¤¬¤¢¤ë
                 If WorkItem.HasChildNodes Then
                     '»ÈÍÑ³Î¼ÂÀßÄê¡¦³Æ¼ï¿äÄê
-                    Dim tmpcnt As Integer = 0
+                    Dim tmpcnt As Integer = PartsItemCnt
                     With PartsDefItems
                         '¹àÌÜ¤Î²Ã»»¤ÈÉ®ÅÙÍÞÀ©¤Î¤¿¤áFor EachÎã³°½èÍý¤Ç²¦¤ó¤À½èÍý¤Ë¼ÂÁõ¾õ¤Ï¹¹¿·
                         For Each i As XmlNode In WorkItem.ChildNodes
@@ -400,6 +404,7 @@ ERROREXIT:
         On Error GoTo ERROREXIT
         Dim r As Integer = 0
         AccessCategoryCnt = 0
+        AccessDFI = Nothing
         'xmlÆâ¤Î³Æ¹àÌÜÃÍ¤ò¼èÆÀ
         Dim eList As XmlNodeList = xDF.DocumentElement.ChildNodes
         Dim WorkItem As XmlNode
@@ -408,7 +413,7 @@ ERROREXIT:
                 '¥è¥ê¾ÚÄêµÁ¥¢¥¤¥Æ¥àÂ°À­¤¬¤¢¤ë
                 If WorkItem.HasChildNodes Then
                     '»ÈÍÑ³Î¼ÂÀßÄê¡¦³Æ¼ï¿äÄê
-                    Dim tmpcnt As Integer = 0
+                    Dim tmpcnt As Integer = AccessCategoryCnt
                     With AccessDefItems
                         '¹àÌÜ¤Î²Ã»»¤ÈÉ®ÅÙÍÞÀ©¤Î¤¿¤áFor EachÎã³°½èÍý¤Ç²¦¤ó¤À½èÍý¤Ë¼ÂÁõ¾õ¤Ï¹¹¿·
                         For Each i As XmlNode In WorkItem.ChildNodes
@@ -448,6 +453,7 @@ ERROREXIT:
         On Error GoTo ERROREXIT
         Dim r As Integer = 0
         OptionItemCnt = 0
+        OptionDFI = Nothing
         'xmlÆâ¤Î³Æ¹àÌÜÃÍ¤ò¼èÆÀ
         Dim eList As XmlNodeList = xDF.DocumentElement.ChildNodes
         Dim WorkItem As XmlNode
@@ -456,7 +462,7 @@ ERROREXIT:
                 '¥è¥ê¾ÚÄêµÁ¥¢¥¤¥Æ¥àÂ°À­¤¬¤¢¤ë
                 If WorkItem.HasChildNodes Then
                     '»ÈÍÑ³Î¼ÂÀßÄê¡¦³Æ¼ï¿äÄê
-                    Dim tmpcnt As Integer = 0
+                    Dim tmpcnt As Integer = OptionItemCnt
                     With OptionDefItems
                         '¹àÌÜ¤Î²Ã»»¤ÈÉ®ÅÙÍÞÀ©¤Î¤¿¤áFor Each¤Ç°ìÂÐ¤ÎÁàºî±½Ç½¤òÀ¸¤«¤¹
                         For Each i As XmlNode In WorkItem.ChildNodes
@@ -519,6 +525,7 @@ ERROREXIT:
         On Error GoTo ERROREXIT
         Dim r As Integer = 0
         PageAttrItemCnt = 0
+        PageAttrDFI = Nothing
         'xmlÆâ¤Î³Æ¹àÌÜÃÍ¤ò¼èÆÀ
         Dim eList As XmlNodeList = xDF.DocumentElement.ChildNodes
         Dim WorkItem As XmlNode
@@ -527,7 +534,7 @@ ERROREXIT:
                 '¥è¥ê¾ÚÄêµÁ¥¢¥¤¥Æ¥àÂ°À­¤¬¤¢¤ë
                 If WorkItem.HasChildNodes Then
                     '»ÈÍÑ³Î¼ÂÀßÄê¡¦³Æ¼ï¿äÄê
-                    Dim tmpcnt As Integer = 0
+                    Dim tmpcnt As Integer = PageAttrItemCnt
                     With PageAttrDefItems
                         '¹àÌÜ¤Î²Ã»»¤ÈÉ®ÅÙÍÞÀ©¤Î¤¿¤áFor Each¤Ç°ìÂÐ¤ÎÁàºî±½Ç½¤òÀ¸¤«¤¹
                         For Each i As XmlNode In WorkItem.ChildNodes
