@@ -1456,10 +1456,13 @@ L0:
     End Function
 
     ''' <summary>
-    ''' Returns True when the API reports success with a nonzero result. A Nothing value deletes the
-    ''' key.
+    ''' Returns True when the API reports success with a nonzero result, and throws an IOException
+    ''' when it returns zero. A Nothing value deletes the key.
     ''' </summary>
     Private Function SetBrideliaINI(ByVal strFileName As String, ByVal strSectionName As String, ByVal strKeyName As String, ByVal strValue As String) As Boolean
-        Return (WritePrivateProfileString(strSectionName, strKeyName, strValue, strFileName) <> 0)
+        If WritePrivateProfileString(strSectionName, strKeyName, strValue, strFileName) = 0 Then
+            Throw New IOException("Could not write " & strKeyName & " to " & strFileName)
+        End If
+        Return True
     End Function
 End Class
