@@ -274,16 +274,17 @@ Public Class LinkList
             Dim Loop1 As Integer
             Dim sqlCmd As SqlCommand
             Dim LinkConfig As New brideliaDbConnection
-            Dim cnBridelia As SqlConnection = LinkConfig.GetOpenedConnectionUsingBrideliaINI
-            ' The table is emptied before inserting, so it holds only rows from this file. An
-            ' insert that throws ends the loop with the earlier rows kept.
-            sqlCmd = New SqlCommand("TRUNCATE TABLE LINKLISTINFO", cnBridelia)
-            sqlCmd.ExecuteNonQuery()
-            For Loop1 = 0 To InsertLinkList.Length - 1
-                sqlCmd = New SqlCommand(InsertLinkList(Loop1), cnBridelia)
+            Using cnBridelia As SqlConnection = LinkConfig.GetOpenedConnectionUsingBrideliaINI
+                ' The table is emptied before inserting, so it holds only rows from this file. An
+                ' insert that throws ends the loop with the earlier rows kept.
+                sqlCmd = New SqlCommand("TRUNCATE TABLE LINKLISTINFO", cnBridelia)
                 sqlCmd.ExecuteNonQuery()
-            Next
-            LinkConfig.CloseConnection()
+                For Loop1 = 0 To InsertLinkList.Length - 1
+                    sqlCmd = New SqlCommand(InsertLinkList(Loop1), cnBridelia)
+                    sqlCmd.ExecuteNonQuery()
+                Next
+                LinkConfig.CloseConnection()
+            End Using
             Return 0
         Catch ex As Exception
             Return Err.Number
