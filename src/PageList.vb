@@ -62,28 +62,29 @@ Public Class PageList
     Public Sub AddGetPageItem(wFI As FileInfo)
         Try
             If wFI.Exists Then
-                Dim wSR As StreamReader = New StreamReader(wFI.FullName, Encoding.Default)
-                Dim line As String = wSR.ReadLine()
-                If line <> Nothing Then
-                    If line <> "" Then
-                        ' *** check line string
-                        Dim Fields() As String = line.Split(vbTab)
-                        ' If the line has fewer than three fields, the exception is swallowed and
-                        ' length is not incremented, so the next add overwrites this partly filled
-                        ' slot.
-                        ReDim Preserve wPageList.PageItems(wPageList.length)
-                        wPageList.PageItems(wPageList.length).PageID = Fields(0)
-                        wPageList.PageItems(wPageList.length).JA_TITLE = Fields(1)
-                        wPageList.PageItems(wPageList.length).EN_TITLE = Fields(2)
-                        wPageList.length += 1
-                        line = wSR.ReadLine()
+                Using wSR As StreamReader = New StreamReader(wFI.FullName, Encoding.Default)
+                    Dim line As String = wSR.ReadLine()
+                    If line <> Nothing Then
+                        If line <> "" Then
+                            ' *** check line string
+                            Dim Fields() As String = line.Split(vbTab)
+                            ' If the line has fewer than three fields, the exception is swallowed and
+                            ' length is not incremented, so the next add overwrites this partly filled
+                            ' slot.
+                            ReDim Preserve wPageList.PageItems(wPageList.length)
+                            wPageList.PageItems(wPageList.length).PageID = Fields(0)
+                            wPageList.PageItems(wPageList.length).JA_TITLE = Fields(1)
+                            wPageList.PageItems(wPageList.length).EN_TITLE = Fields(2)
+                            wPageList.length += 1
+                            line = wSR.ReadLine()
+                        Else
+                            Return
+                        End If
                     Else
-                        Return
+                        ' line = nothing to return
+                        Return ' nothing
                     End If
-                Else
-                    ' line = nothing to return
-                    Return ' nothing
-                End If
+                End Using
             Else
                 Return
             End If
