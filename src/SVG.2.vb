@@ -29,7 +29,7 @@ Partial Public Class SVG
                             ' Right("00" & ..., 2). Example: colour (255, 128, 5) becomes
                             ' "fill:#FF8005;".
                             strFillColor = "fill:#" & Right("00" & Hex(.CallOutColor.R.ToString), 2) & Right("00" & Hex(.CallOutColor.G.ToString), 2) & Right("00" & Hex(.CallOutColor.B.ToString), 2) & ";"
-                            Xe.SetAttribute("style", strFillColor)
+                            Xe.SetAttribute("style", styleParameter.TrimEnd().TrimEnd(";"c) & ";" & strFillColor)
                         End With
                     End If
                 Else
@@ -216,7 +216,7 @@ Partial Public Class SVG
 
             ' 修復可能なエラーの可能性あり？
 
-            MsgBox(ex.Response.ToString)
+            If ex.Response IsNot Nothing Then MsgBox(ex.Response.ToString)
             ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_SVGLoadError & My.Resources.AP_FileName & ex.Message)
             Return Err.Number
 
@@ -245,10 +245,11 @@ Partial Public Class SVG
             ' UTF8Encoding(False) writes no byte-order mark.
             OutPutSetting.Encoding = New System.Text.UTF8Encoding(False)
 
-            Dim wt As XmlWriter = System.Xml.XmlWriter.Create(FileName, OutPutSetting)
+            Using wt As XmlWriter = System.Xml.XmlWriter.Create(FileName, OutPutSetting)
 
-            xDoc.WriteTo(wt)
-            wt.Close()
+                xDoc.WriteTo(wt)
+                wt.Close()
+            End Using
             ' A successful save releases the document, so it must be loaded again before further
             ' edits or saves.
             xDoc = Nothing
@@ -289,10 +290,12 @@ Partial Public Class SVG
 
             Ret = BackWorkSVG(Application.CommonAppDataPath & "\in.svg", FileName)
 
-            Return 0
+            Return Ret
         Catch ex As XmlException
             ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_SVGSaveError & My.Resources.AP_FileName & My.Resources.AP_C & FileName & ex.Message)
             Return Err.Number
+        Finally
+            If xwOut IsNot Nothing Then xwOut.Close()
         End Try
     End Function
 
@@ -480,8 +483,8 @@ Partial Public Class SVG
                                             ' Tspan 要素に属性タグが存在するとき
                                             ' 　　基本x, y, style fontsize などの設定を行う
                                             ' X、Yを取得すると共に、フォント関連の設定を行う
-                                            spanX = tagChild.Attributes.GetNamedItem("x").Value
-                                            spanY = tagChild.Attributes.GetNamedItem("y").Value
+                                            If tagChild.Attributes.GetNamedItem("x") IsNot Nothing Then spanX = tagChild.Attributes.GetNamedItem("x").Value
+                                            If tagChild.Attributes.GetNamedItem("y") IsNot Nothing Then spanY = tagChild.Attributes.GetNamedItem("y").Value
 
                                             Dim tspanElement As XmlElement = tagChild
 
