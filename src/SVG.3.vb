@@ -75,8 +75,8 @@ L1:
             If Len(Trim(wSts(li))) > 0 Then
                 Dim wChld() As String
                 wChld = Split(wSts(li), ":")
-                If wChld.Length > 0 Then
-                    If StrConv(Trim(wChld(0)), vbLowerCase) = StrConv(StyleName, vbLowerCase) And Len(Trim(wChld(1))) > 0 Then
+                If wChld.Length > 1 Then
+                    If StrConv(Trim(wChld(0)), vbLowerCase) = StrConv(StyleName, vbLowerCase) AndAlso Len(Trim(wChld(1))) > 0 Then
                         GetStyleParameter = Trim(wChld(1))
                         Exit For
                     End If
@@ -382,8 +382,10 @@ L0:
                     For Each xAttr As Xml.XmlAttribute In xChil.Attributes
                         Select Case xAttr.Name
                             Case transformAttr
-                                mStr = ChangeTransformPara(xAttr.Value)
-                                xAttr.Value = mStr
+                                If InStr(StrConv(xAttr.Value, vbLowerCase), "matrix") > 0 And Not (Replace(StrConv(xAttr.Value, vbLowerCase), "matrix", "") Like "*[a-df-z]*") Then
+                                    mStr = ChangeTransformPara(xAttr.Value)
+                                    xAttr.Value = mStr
+                                End If
                             Case StrokeWidthAttr
                                 ' Only negative exponents are rewritten. A width such as "1E+3" is
                                 ' left as it stands.
@@ -392,6 +394,9 @@ L0:
                                 End If
                             Case "style"
                                 mStr = ChangeStrokeWidthPara(xAttr.ChildNodes)
+                                If Len(mStr) > 0 Then
+                                    xAttr.Value = mStr
+                                End If
                         End Select
                     Next
                 End If
@@ -499,12 +504,12 @@ L0:
         Dim wLi As Integer
         For wLi = 1 To Len(Trim(wStr))
             If SetCamma Then
-                If Mid(wStr, wLi, 1) < "0" And "9" < Mid(wStr, wLi, 1) Or "." <> Mid(wStr, wLi, 1) Then
+                If (Mid(wStr, wLi, 1) < "0" Or "9" < Mid(wStr, wLi, 1)) And "." <> Mid(wStr, wLi, 1) Then
                     Return False
                 End If
             Else
 
-                If Mid(wStr, wLi, 1) < "0" And "9" < Mid(wStr, wLi, 1) Then
+                If Mid(wStr, wLi, 1) < "0" Or "9" < Mid(wStr, wLi, 1) Then
                     Return False
                 End If
             End If
@@ -594,7 +599,7 @@ L0:
 
         On Error GoTo L0
 
-        ChangeStrokeWidthPara = 0
+        ChangeStrokeWidthPara = ""
 
         Dim xChil As Xml.XmlNode
         Dim mStr() As String
@@ -682,6 +687,8 @@ L0:
                 Next
             Catch ex As NullReferenceException
                 Return -1
+            Catch ex As InvalidCastException
+                Return -1
             End Try
         End Get
     End Property
@@ -705,6 +712,8 @@ L0:
                     End If
                 Next
             Catch ex As NullReferenceException
+                Return -1
+            Catch ex As InvalidCastException
                 Return -1
             End Try
         End Get
