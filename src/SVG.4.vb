@@ -29,11 +29,11 @@ Partial Public Class SVG
                     End Select
                 Next
                 If (Len(Trim(wWidthOriginalAttr)) = 0 Or Len(Trim(wHeightOriginalAttr)) = 0) And Len(Trim(wViewBoxOriginalAttr)) > 0 Then
-                    Dim wViewBox() As String = Split(wViewBoxOriginalAttr)
+                    Dim wViewBox() As String = wViewBoxOriginalAttr.Split(New Char() {" "c, ","c, ControlChars.Tab, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                     Dim wOrigW As String
                     Dim wOrigH As String
 
-                    If wViewBox.Length > 0 Then
+                    If wViewBox.Length > 3 Then
                         wOrigW = wViewBox(2)
                         wOrigH = wViewBox(3)
                         wCnt = AddAttribute(xNode, "width", wOrigW)
@@ -134,7 +134,7 @@ Err_Handler:
         Dim wLen As Integer
         Dim wStr As String = ""
 
-        wLen = Len(Trim(wText))
+        wLen = Len(wText)
         For wCnt = 1 To wLen
             If Mid(wText, wCnt, 1) Like wAText Then
                 wStr &= Mid(wText, wCnt, 1)
@@ -470,9 +470,8 @@ Err_Handler:
                                 xTextNode.FirstChild.InnerText = xTextTags.TextTags(wCnt).NodeValue
                                 If xTspanNodes.Count > 1 Then
                                     '2区間目以降のタグは消す
-                                    For wCntSpan = 1 To xTextNode.ChildNodes.Count - 1
-                                        xItemNode = xTextNode.Item(CStr(wCntSpan))
-                                        xOldNode = xTextNode.RemoveChild(xItemNode)
+                                    For wCntSpan = xTextNode.ChildNodes.Count - 1 To 1 Step -1
+                                        xTextNode.RemoveChild(xTextNode.ChildNodes(wCntSpan))
                                     Next
                                 End If
                             Else
