@@ -35,7 +35,7 @@ Partial Public Class SVG
         t(0) = Trim(wStr)
 
         If wDivideStrings = True Then
-            l = HotLinkConfig.DivideTextNodeStrings.Trim.Length
+            l = HotLinkConfig.DivideTextNodeStrings.Length
             For i = 1 To l
                 ReDim tt(UBound(t))
                 tt = t
@@ -61,7 +61,7 @@ Partial Public Class SVG
                 Next
             Next
         Else
-            m = HotLinkConfig.DelimiterCharacters.Trim.Length
+            m = HotLinkConfig.DelimiterCharacters.Length
             For i = 1 To m
                 ReDim tt(UBound(t))
                 tt = t
@@ -292,13 +292,14 @@ CheckDividedError:
         '       Add New element
         TextTagStartPos = 1
         For LoopCount = 0 To xParas.Count - 1
-            ' Positions are measured in the untrimmed NodeValue, searching from the previous
-            ' word's start. Leading spaces therefore still shift the first word.
+            ' Positions are measured in the untrimmed NodeValue, searching from the end of the
+            ' previous word. Leading spaces therefore still shift the first word.
             TextTagStartPos = InStr(TextTagStartPos, xSVGTextTag.NodeValue, xParas.wParas(LoopCount))
             ' Example: with matrix e = 100, font size 12 and a word starting at character 7, the
             ' result is 100 + 6 × 6 = 136. The offset is added to e in the parent's units and is
             ' not scaled by a to d.
             xPos = xSVGTextTag.matrix(4) + (TextTagStartPos - 1) * cSize
+            TextTagStartPos += Len(xParas.wParas(LoopCount))
 
             '           Create new element
             newXmlElmt = xDoc.CreateElement(CONST_textTagName, SVGNS)
@@ -332,6 +333,7 @@ CheckDividedError:
                         Dim wFont As String = GetStyleParameter(mStr, "font-size")
                         If Len(Trim(wFont)) = 0 Then
                             'add font-size
+                            If Len(Trim(mStr)) > 0 AndAlso Not Trim(mStr).EndsWith(";") Then mStr &= ";"
                             mStr &= "font-size:" & xSVGTextTag.FontSize & xSVGTextTag.FontSizeUnit & ";"
                         Else
                             wChangeFont = True
@@ -340,6 +342,7 @@ CheckDividedError:
                         wFont = GetStyleParameter(mStr, "font-family")
                         If Len(Trim(wFont)) = 0 Then
                             'add font-family
+                            If Len(Trim(mStr)) > 0 AndAlso Not Trim(mStr).EndsWith(";") Then mStr &= ";"
                             mStr &= "font-family:'ArialMT';"
                         Else
                             wChangeFont = True
@@ -492,7 +495,7 @@ DivideTextNodeError:
             'Loop start for each children
             wAddText = ""
 
-            ' oldY starts at 0, so leading tspans at y 0 join the first line without a flush.
+            ' oldY and addX take the first tspan's y and x, so it opens the first line without a flush.
             oldY = 0
             addX = 0
             chX = 0
@@ -521,6 +524,10 @@ DivideTextNodeError:
                             chY = wTextElementInfos(i).ChildElemenets(j).Attrs(k).AttrData
                     End Select
                 Next
+                If j = 0 Then
+                    addX = CDbl(chX)
+                    oldY = CDbl(chY)
+                End If
                 '----+----
                 'Add Element
                 If Math.Abs(oldY - CDbl(chY)) > 0.1 Then
@@ -717,7 +724,7 @@ DivideTextNodeError:
                 '----+----
                 newSubXMLElement.SetAttribute("x", "0")
                 newSubXMLElement.SetAttribute("y", "0")
-                wParaStr = mstr
+                wParaStr = CType(mstr.Clone(), String())
                 For k = 0 To wTextElementInfos(i).ChildElemenets(j).Attrs.Length - 1
                     aName = wTextElementInfos(i).ChildElemenets(j).Attrs(k).name.ToLower
                     Select Case aName

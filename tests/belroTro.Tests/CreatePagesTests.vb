@@ -21,12 +21,13 @@ Public Class CreatePagesRun
         WriteLines(Path.Combine(pl, PageA & "_OPTION.txt"), "COLOR|OPTION|A-100||RED|赤")
         WriteLines(Path.Combine(pl, PageB & ".txt"), PageB & "|燃料|Fuel|" & PageB & ".svg|" & PageB & ".pdf",
                    "HOTLINKSET|1|5|N|||-|[0-9]||", "1|C-300|ホース", "AB|D-400|クランプ")
-        WriteSvg(Path.Combine(ill, PageA & ".svg"), "1", "2", "3")
+        WriteSvg(Path.Combine(ill, PageA & ".svg"), "1", "2", "3", "<tspan x=""0"" y=""5"">UPPER</tspan><tspan x=""0"" y=""17"">LOWER</tspan>")
         WriteSvg(Path.Combine(ill, PageB & ".svg"), "1", "AB")
         File.WriteAllText(Path.Combine(ill, PageB & ".pdf"), "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
         Dim c As HotLinkConfiguration = Config()
         c.PLDefinitionXML = Path.Combine(Dir, "def.xml")
         c.PDFFolderList = {ill}
+        c.TspanDivide = True
         UseDatabase(c, "TEST")
         c.UpdateINIFile()
 
@@ -74,6 +75,14 @@ Public Class CreatePagesTests
         Assert.True(File.Exists(Path.Combine(moved, "Error.txt")))
         Assert.Equal(1, Run.PageInfo.Select("PAGEID='" & Run.PageA & "'").Length)
         Assert.Equal(1, Run.LinkListInfo.Select("PNUM='A-100' AND LINKPAGEID='P999'").Length)
+    End Sub
+
+    <Fact>
+    Public Sub TspanDivideKeepsEachLineOfAText()
+        ' The first line's tspan sits at y 5, not 0, as illustration tools usually write it.
+        Dim svg As String = Run.Read(Run.PageA & "_1.svg")
+        Assert.Contains(">UPPER</tspan>", svg)
+        Assert.Contains(">LOWER</tspan>", svg)
     End Sub
 
     <Fact>
