@@ -537,13 +537,15 @@ Err_Trap:
                         ' The caption file is read as Shift-JIS and written as UTF-8 with a byte
                         ' order mark. The output sits beside the swf output, with its last three
                         ' characters replaced by "txt".
-                        Dim sr As New System.IO.StreamReader(swfFile.FullName + "\" + tmpStr + ".txt", System.Text.Encoding.GetEncoding("Shift-JIS"))
-                        Dim sw As New System.IO.StreamWriter(swfFileName.Substring(0, swfFileName.Length - 3) + "txt", False, Encoding.UTF8)
-                        sw.Write(sr.ReadToEnd)
-                        sw.Close()
-                        sr.Close()
-                        sr.Dispose()
-                        sw.Dispose()
+                        Using sr As New System.IO.StreamReader(swfFile.FullName + "\" + tmpStr + ".txt", System.Text.Encoding.GetEncoding("Shift-JIS"))
+                            Using sw As New System.IO.StreamWriter(swfFileName.Substring(0, swfFileName.Length - 3) + "txt", False, Encoding.UTF8)
+                                sw.Write(sr.ReadToEnd)
+                                sw.Close()
+                                sr.Close()
+                                sr.Dispose()
+                                sw.Dispose()
+                            End Using
+                        End Using
                     Else
                         BolTxt = False
                     End If
@@ -621,7 +623,7 @@ Err_Trap:
             sw.Close()
 
         Catch ex As Exception
-
+            If sw IsNot Nothing Then sw.Dispose()
             Return -1
         End Try
 
