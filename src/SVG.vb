@@ -675,6 +675,9 @@ Partial Public Class SVG
 
                 'ホットリンク設定処理
                 Result = SetHotLink(wHotLinkItems)
+                If Result <> 0 Then
+                    Return Result
+                End If
 
                 'ホットリンクが設定されたテキスト要素一覧リストへ要素を移す
                 For i = 0 To wHotLinkItems.Length - 1
@@ -732,14 +735,14 @@ ErrorHandler:
                 AElement = xDoc.CreateElement(aTag, SVGNS)
                 ' A click with getDetail() = 2 is a double click and calls doShop. Any other click
                 ' calls pushIllustParts. Both get the same "id" plus label value.
-                AElement.SetAttribute("onclick", "if(evt.getDetail() == 2) { doShop('id" & TargetTextNode.NodeValue & "');} else {pushIllustParts('id" & TargetTextNode.NodeValue & "');}")
+                AElement.SetAttribute("onclick", "if(evt.getDetail() == 2) { doShop('id" & ToScriptLiteral(TargetTextNode.NodeValue) & "');} else {pushIllustParts('id" & ToScriptLiteral(TargetTextNode.NodeValue) & "');}")
             Else
                 AElement = xDoc.CreateElement(aTag, SVGNS)
                 ' The attribute is built with the XLink namespace URI so that "xlink:href" is
                 ' written with its prefix bound. A plain SetAttribute with "xlink:href" would not
                 ' bind that namespace.
                 Dim wAttr As XmlAttribute = CType(xDoc.CreateNode(XmlNodeType.Attribute, "xlink", "href", "http://www.w3.org/1999/xlink"), XmlAttribute)
-                wAttr.Value = "JavaScript:pushIllustParts('id" & TargetTextNode.NodeValue & "')"
+                wAttr.Value = "JavaScript:pushIllustParts('id" & ToScriptLiteral(TargetTextNode.NodeValue) & "')"
                 AElement.Attributes.SetNamedItem(wAttr)
             End If
 
@@ -809,6 +812,22 @@ ErrorHandler:
         End If
     End Function
 
+    ''' <summary>
+    ''' Writes a value for use inside a quoted script string. Characters other than letters,
+    ''' digits, "_", "-" and "." become \u escapes, so the script sees the same text.
+    ''' </summary>
+    Private Shared Function ToScriptLiteral(ByVal Value As String) As String
+        Dim sb As New System.Text.StringBuilder()
+        For Each c As Char In Value
+            If Char.IsLetterOrDigit(c) OrElse c = "_"c OrElse c = "-"c OrElse c = "."c Then
+                sb.Append(c)
+            Else
+                sb.Append("\u").Append(AscW(c).ToString("x4"))
+            End If
+        Next
+        Return sb.ToString()
+    End Function
+
     'フォントデータの書き換え
     Public Function ReplaceFont(ByVal TextElement As XmlElement) As Integer
 
@@ -838,8 +857,8 @@ ErrorHandler:
                     Else
                         '追加
                         With HLConfig
-                            ' The new entry is added straight after the existing style text.
-                            SetValue = styleValue & fontFamilyPara + ":'" & IE7FontType & "';"
+                            ' The new entry is added after the existing style text, with a ";" between when missing.
+                            SetValue = styleValue & If(styleValue.TrimEnd().EndsWith(";"), "", ";") & fontFamilyPara + ":'" & IE7FontType & "';"
                             TextElement.SetAttribute(styleAttr, SetValue)
                         End With
                     End If
@@ -902,7 +921,7 @@ ErrorHandler:
                     Else
                         '追加
                         With HLConfig
-                            SetValue = styleValue & "fill:#" & _
+                            SetValue = styleValue & If(styleValue.TrimEnd().EndsWith(";"), "", ";") & "fill:#" & _
                             Right("00" & Hex(.CallOutColor.R.ToString), 2) & Right("00" & Hex(.CallOutColor.G.ToString), 2) & Right("00" & Hex(.CallOutColor.B.ToString), 2) & ";"
                             TextElement.SetAttribute(styleAttr, SetValue)
                         End With
