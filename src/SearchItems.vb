@@ -96,7 +96,7 @@ Public Class SearchItems
                         ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + My.Resources.AP_ININotDefined + My.Resources.AP_ProcessStop)
                         Return -2
                     Case Else
-                        ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + My.Resources.AP_INILoadError + My.Resources.AP_ProcessStop + My.Resources.AP_C + Err.Description(INIRetValue))
+                        ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + My.Resources.AP_INILoadError + My.Resources.AP_ProcessStop + My.Resources.AP_C + INIRetValue.ToString)
                         Return INIRetValue
                 End Select
             Else
@@ -110,8 +110,7 @@ Public Class SearchItems
     End Function
 
     ''' <summary>
-    ''' Returns 0 whether or not the load succeeded. A missing file or malformed XML only raises a
-    ''' message box.
+    ''' Returns 0 when loaded. A missing file or malformed XML shows its message and returns -1.
     ''' </summary>
     Public Function LoadDefinitionFile(strDefinitionFile As String) As Integer
         xDF = New XmlDocument
@@ -120,10 +119,11 @@ Public Class SearchItems
             xDF.Load(strDefinitionFile)
 
         Catch ex As FileNotFoundException
-            MsgBox("")
-
+            MsgBox(ex.Message)
+            Return -1
         Catch ex As XmlException
-            MsgBox("")
+            MsgBox(ex.Message)
+            Return -1
         End Try
 
         Return 0
@@ -186,6 +186,7 @@ Public Class SearchItems
             End If
 
         Catch ex As Exception
+            ErrMsgs.Add(My.Resources.AP_Error + My.Resources.AP_C + ex.Message)
             Return Err.Number
         End Try
     End Function
