@@ -126,11 +126,11 @@ Public Class OptionList
                     If KaRecs.Length <> 6 Then ReDim Preserve KaRecs(6)
                     ReDim Preserve wOPTIONLIST.Options(OptIDX)
                     wOPTIONLIST.Options(OptIDX).OPTIONTAG = KaRecs(0)
-                    wOPTIONLIST.Options(OptIDX).OPTIONTYPE = KaRecs(1)
-                    wOPTIONLIST.Options(OptIDX).PNUM = KaRecs(2)
-                    wOPTIONLIST.Options(OptIDX).TAG = KaRecs(3)
-                    wOPTIONLIST.Options(OptIDX).DATA1 = KaRecs(4)
-                    wOPTIONLIST.Options(OptIDX).DATA2 = KaRecs(5)
+                    wOPTIONLIST.Options(OptIDX).OPTIONTYPE = If(KaRecs(1), "")
+                    wOPTIONLIST.Options(OptIDX).PNUM = If(KaRecs(2), "")
+                    wOPTIONLIST.Options(OptIDX).TAG = If(KaRecs(3), "")
+                    wOPTIONLIST.Options(OptIDX).DATA1 = If(KaRecs(4), "")
+                    wOPTIONLIST.Options(OptIDX).DATA2 = If(KaRecs(5), "")
                     OptIDX += 1
                 Next
             Else
@@ -159,6 +159,7 @@ Public Class OptionList
                         End If
                     End If
                 Next
+                If CNT = 0 Then Return (New String() {})
                 Return (OptArray)
             Else
                 Return (Nothing)
@@ -258,15 +259,16 @@ Public Class OptionList
             Dim Cnt As Integer
             Dim SCommand As SqlClient.SqlCommand
             Dim brideliaDBConnection As New brideliaDbConnection
-            Dim SqlConnection As SqlClient.SqlConnection = brideliaDBConnection.GetOpenedConnectionUsingBrideliaINI
-            SCommand = New SqlClient.SqlCommand("TRUNCATE TABLE OPTIONDEFINFO", SqlConnection)
-            SCommand.ExecuteNonQuery()
-
-            For Cnt = 0 To QueryString.Length - 1
-                SCommand = New SqlClient.SqlCommand(QueryString(Cnt), SqlConnection)
+            Using SqlConnection As SqlClient.SqlConnection = brideliaDBConnection.GetOpenedConnectionUsingBrideliaINI
+                SCommand = New SqlClient.SqlCommand("TRUNCATE TABLE OPTIONDEFINFO", SqlConnection)
                 SCommand.ExecuteNonQuery()
-            Next
-            brideliaDBConnection.CloseConnection()
+
+                For Cnt = 0 To QueryString.Length - 1
+                    SCommand = New SqlClient.SqlCommand(QueryString(Cnt), SqlConnection)
+                    SCommand.ExecuteNonQuery()
+                Next
+                brideliaDBConnection.CloseConnection()
+            End Using
             Return (0)
         Catch ex As Exception
             Return (Err.Number)
@@ -301,7 +303,7 @@ Public Class OptionList
                     End If
 
                     SubValues = "(ODATE,OPTIONCODE,OPTIONTYPE,PNUM,TAG,DATA1,DATA2"
-                    VLU = "VALUES('" + RegDateTime.ToString + "','" + Replace(frec(0), "'", "''") + "','" + Replace(frec(1), "'", "''") + "','" + Replace(frec(2), "'", "''") + "','" + Replace(frec(3), "'", "''") + "','" + Replace(frec(4), "'", "''") + "','" + Replace(frec(5), "'", "''") + "'"
+                    VLU = "VALUES('" + RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "','" + Replace(frec(0), "'", "''") + "','" + Replace(frec(1), "'", "''") + "','" + Replace(frec(2), "'", "''") + "','" + Replace(frec(3), "'", "''") + "','" + Replace(frec(4), "'", "''") + "','" + Replace(frec(5), "'", "''") + "'"
 
                     ReDim Preserve SC(ArrayCNT)
                     SC(ArrayCNT) = "INSERT INTO OPTIONDEFINFO " + SubValues + ")" + " " + VLU + ")"
