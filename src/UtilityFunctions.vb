@@ -3,7 +3,7 @@ Option Explicit On
 Public Class UtilityFunctions
 
     Private Shared SEPARATOR_STRING As String = "------------------------------------------------"
-    Private Shared BLANK_STRING As String = "------------------------------------------------"
+    Private Shared BLANK_STRING As String = ""
 
     ''' <summary>
     ''' ErrMsgs doubles as the log, so every screen message is also stored there.
