@@ -40,9 +40,9 @@ Public Class frmDbBackUp
                         Return -2
                     Case Else
                         If CmdLine = True Then
-                            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(ret))
+                            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & ret.ToString)
                         Else
-                            MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(ret), MsgBoxStyle.Critical, My.Resources.AP_Error)
+                            MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & ret.ToString, MsgBoxStyle.Critical, My.Resources.AP_Error)
                         End If
                         Return ret
                 End Select
@@ -128,16 +128,21 @@ Public Class frmDbBackUp
             ' Each export returns -1 instead of throwing, so all three tables run in this order
             ' even when an earlier one fails.
             ret = CreatePAGEINFOBackup(OutFolder)
-            ret = CreateILLUSTINFOBackup(OutFolder)
-            ret = CreateBOOKINFOBackup(OutFolder)
+            ret = ret Or CreateILLUSTINFOBackup(OutFolder)
+            ret = ret Or CreateBOOKINFOBackup(OutFolder)
             ToolStripStatusLabel1.Text = ""
-            MsgBox("処理が終了しました。", vbOKOnly, "ﾊﾞｯｸｱｯﾌﾟ処理")
+            If ret <> 0 Then
+                MsgBox("処理中にｴﾗｰが発生しました。", MsgBoxStyle.Critical, My.Resources.AP_Error)
+            Else
+                MsgBox("処理が終了しました。", vbOKOnly, "ﾊﾞｯｸｱｯﾌﾟ処理")
+            End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, My.Resources.AP_Error)
         End Try
     End Sub
 
     Private Function CreatePAGEINFOBackup(ByVal OutFolder As String) As Integer
+        Dim sw As System.IO.StreamWriter = Nothing
         Try
 
             Dim dtPageInfo As DataTable
@@ -146,7 +151,7 @@ Public Class frmDbBackUp
             ' PAGEINFO.txt in the folder is emptied as soon as the export starts. Encoding.Default
             ' is the system ANSI code page, so the file reads back correctly only under the same
             ' code page.
-            Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(New System.IO.FileStream(OutFolder & "\PAGEINFO.txt", IO.FileMode.Create), System.Text.Encoding.Default)
+            sw = New System.IO.StreamWriter(New System.IO.FileStream(OutFolder & "\PAGEINFO.txt", IO.FileMode.Create), System.Text.Encoding.Default)
 
             Dim outString As String
             Dim cnt As Integer
@@ -183,6 +188,7 @@ Public Class frmDbBackUp
             sw.Close()
             Return 0
         Catch ex As Exception
+            If sw IsNot Nothing Then sw.Close()
             Me.Enabled = True
             Return -1
         End Try
@@ -210,11 +216,12 @@ Public Class frmDbBackUp
         End Using
     End Function
     Private Function CreateILLUSTINFOBackup(ByVal OutFolder As String) As Integer
+        Dim sw As System.IO.StreamWriter = Nothing
         Try
 
             Dim dtIllustInfo As DataTable
             Dim dr As DataRow
-            Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(New System.IO.FileStream(OutFolder & "\ILLUSTINFO.txt", IO.FileMode.Create), System.Text.Encoding.Default)
+            sw = New System.IO.StreamWriter(New System.IO.FileStream(OutFolder & "\ILLUSTINFO.txt", IO.FileMode.Create), System.Text.Encoding.Default)
 
             Dim outString As String
             Dim cnt As Integer
@@ -244,6 +251,7 @@ Public Class frmDbBackUp
             dtIllustInfo = Nothing
             Return 0
         Catch ex As Exception
+            If sw IsNot Nothing Then sw.Close()
             Me.Enabled = True
             Return -1
         End Try
@@ -267,11 +275,12 @@ Public Class frmDbBackUp
         End Using
     End Function
     Private Function CreateBOOKINFOBackup(ByVal OutFolder As String) As Integer
+        Dim sw As System.IO.StreamWriter = Nothing
         Try
 
             Dim dtBookInfo As DataTable
             Dim dr As DataRow
-            Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(New System.IO.FileStream(OutFolder & "\BOOKINFO.txt", IO.FileMode.Create), System.Text.Encoding.Default)
+            sw = New System.IO.StreamWriter(New System.IO.FileStream(OutFolder & "\BOOKINFO.txt", IO.FileMode.Create), System.Text.Encoding.Default)
 
             Dim outString As String
             Dim cnt As Integer
@@ -301,6 +310,7 @@ Public Class frmDbBackUp
             dtBookInfo = Nothing
             Return 0
         Catch ex As Exception
+            If sw IsNot Nothing Then sw.Close()
             Me.Enabled = True
             Return -1
         End Try
