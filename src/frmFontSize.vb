@@ -149,7 +149,7 @@ Public Class frmFontSize
                     dSaveMaxFontSize = Format(Double.Parse(TextBoxMaxFontSize.Text), "#.0")
                     With HotLinkConfig
                         If .ExceptAllFontSize(0) = "" Then
-                            .ExceptAllFontSize(0) = "     :" & dSaveMaxFontSize.ToString("F1")
+                            .ExceptAllFontSize(0) = ":" & dSaveMaxFontSize.ToString("F1")
                             ListBoxFontSize.Items.Add("     :" & dSaveMaxFontSize.ToString("F1"))
                         Else
                             For i = 0 To .ExceptAllFontSize.Length - 1
@@ -189,12 +189,11 @@ Public Class frmFontSize
                 ListBoxFontSize.Items.Remove(ListBoxFontSize.SelectedItem)
                 ' Keeps the empty-list marker that Load and Add test for.
                 If ListBoxFontSize.Items.Count = 0 Then .ExceptAllFontSize(0) = ""
-                ' Rebuilds the array from the list box text in display order, so the stored
-                ' entries take the padded display form. The array ends with one element per
-                ' remaining item.
+                ' Rebuilds the array from the list box text in display order, with the display
+                ' padding removed. The array ends with one element per remaining item.
                 For i = 0 To ListBoxFontSize.Items.Count - 1
                     ReDim Preserve .ExceptAllFontSize(iCount)
-                    .ExceptAllFontSize(iCount) = ListBoxFontSize.Items.Item(i)
+                    .ExceptAllFontSize(iCount) = Trim(ListBoxFontSize.Items.Item(i).ToString())
                     iCount = iCount + 1
                 Next
             End With
