@@ -37,9 +37,9 @@ Public Class frmFontType
                 With HotLinkConfig
                     'あるときは追加しない
                     If .ExceptAllFontType(0) = "" Then
-                        .ExceptAllFontType(0) = TextBoxFontType.Text
+                        .ExceptAllFontType(0) = Trim(TextBoxFontType.Text)
                         '発見したフォントをListBoxにも追加する
-                        ListBoxFontType.Items.Add(TextBoxFontType.Text)
+                        ListBoxFontType.Items.Add(Trim(TextBoxFontType.Text))
                     Else
                         chkCnt = 0
                         Dim AllFont As String
