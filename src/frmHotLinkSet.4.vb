@@ -303,7 +303,11 @@ Partial Public Class frmHotLinkSet
                 TextBoxBookFolder.Text = tFI.DirectoryName & "\Book"
                 ListBoxIllustFolder.Items.Add(tFI.DirectoryName & "\SVG")
             End If
+            ButtonUpIllustFolder.Enabled = True
+            ButtonDownIllustFolder.Enabled = True
+            ButtonRemoveIllustFolder.Enabled = True
         Catch ex As Exception
+            MsgBox(ex.Message, vbExclamation + vbOKOnly, "ｴﾗｰ")
         End Try
     End Sub
 
