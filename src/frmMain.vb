@@ -25,7 +25,7 @@ Public Class frmMain
 
             Dim SetConfig As New frmHotLinkSet
             SetConfig.ShowDialog()
-            SetConfig = Nothing
+            SetConfig.Dispose()
             'Update from new setting
             Dim bSuccess As Integer
             ' LoadBrideliaINIFile replaces HotLinkConfig with a new instance, so the values saved by
@@ -60,7 +60,7 @@ Public Class frmMain
             End If
             Dim ObjCreatePages As New frmCreatePages
             ObjCreatePages.ShowDialog()
-            ObjCreatePages = Nothing
+            ObjCreatePages.Dispose()
 
 
         Catch ex As Exception
@@ -76,7 +76,7 @@ Public Class frmMain
             End If
             Dim ObjCreateSVG As New frmSVGDivideTextNode
             ObjCreateSVG.ShowDialog()
-            ObjCreateSVG = Nothing
+            ObjCreateSVG.Dispose()
 
         Catch ex As Exception
             MsgBox(My.Resources.frmMain_004 & ex.Message, vbCritical, My.Resources.AP_Error)
@@ -115,7 +115,7 @@ Public Class frmMain
             End If
             Dim FrmCreateBook As New FrmCreateFolderBook
             FrmCreateBook.ShowDialog()
-            FrmCreateBook = Nothing
+            FrmCreateBook.Dispose()
 
         Catch ex As Exception
             MsgBox(My.Resources.frmMain_008 & ex.Message, vbCritical, My.Resources.AP_Error)
@@ -131,7 +131,7 @@ Public Class frmMain
 
     Private Sub frmMain_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         ' Closing the handle lets the next launch acquire the named mutex.
-        objMutex.Close()
+        If objMutex IsNot Nothing Then objMutex.Close()
     End Sub
 
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -151,6 +151,7 @@ Public Class frmMain
                 If (Me.objMutex.WaitOne(0, False) = False) Then
                     MessageBox.Show(My.Resources.frmMain_009, My.Resources.frmMain_Title_Publisher, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Me.Close()
+                    Return
                 End If
             End If
             ' LoadBrideliaINIFile returns 0 on success and -1 when the file is missing. Any other
@@ -285,7 +286,7 @@ Public Class frmMain
         Try
             Dim frmAbout As New frmAboutBoxaftamaPublisher
             frmAbout.ShowDialog()
-            frmAbout.Close()
+            frmAbout.Dispose()
         Catch ex As Exception
 
         End Try
@@ -316,7 +317,7 @@ Public Class frmMain
             End If
             Dim FrmDB As New frmDbBackUp
             FrmDB.ShowDialog()
-            FrmDB = Nothing
+            FrmDB.Dispose()
 
         Catch ex As Exception
             MsgBox(My.Resources.frmMain_008 & ex.Message, vbCritical, My.Resources.AP_Error)
@@ -331,7 +332,7 @@ Public Class frmMain
             End If
             Dim FrmDB As New frmMargeDB
             FrmDB.ShowDialog()
-            FrmDB = Nothing
+            FrmDB.Dispose()
 
         Catch ex As Exception
             MsgBox(My.Resources.frmMain_008 & ex.Message, vbCritical, My.Resources.AP_Error)
@@ -364,7 +365,7 @@ Public Class frmMain
             End If
             Dim ObjCreateJALVOTECBooks As New frmCreateJALVOTECBooks
             ObjCreateJALVOTECBooks.ShowDialog()
-            ObjCreateJALVOTECBooks = Nothing
+            ObjCreateJALVOTECBooks.Dispose()
 
 
         Catch ex As Exception
