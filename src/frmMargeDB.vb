@@ -65,9 +65,9 @@ Public Class frmMargeDB
                     Return -2
                 Case Else
                     If CmdLine = True Then
-                        ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(intFuncRet))
+                        ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & intFuncRet.ToString)
                     Else
-                        MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(intFuncRet), MsgBoxStyle.Critical, My.Resources.AP_Error)
+                        MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & intFuncRet.ToString, MsgBoxStyle.Critical, My.Resources.AP_Error)
                     End If
                     Return intFuncRet
             End Select
@@ -94,11 +94,10 @@ Public Class frmMargeDB
         My.Application.ChangeUICulture(myCultureName)
 
         ToolStripStatusLabel1.Text = ""
-        HotLinkConfig.INIFileName = BrideliaINIFile
-        ' ComputerName for every connection string comes from this load.
-        intFuncRet = HotLinkConfig.LoadINIFile
         ' ErrMsgs must exist before any step adds to it.
         ErrMsgs = New ErrMessages
+        ' ComputerName for every connection string comes from this load, which reports a failure.
+        intFuncRet = LoadBrideliaINIFile()
 
         Me.Text = "ﾃﾞｰﾀﾍﾞｰｽﾏｰｼﾞ処理"
         Me.LabelBackDate.Text = "登録日付の変更"
@@ -166,26 +165,29 @@ Public Class frmMargeDB
 
         Dim oldDBcn As SqlConnection = New SqlConnection(oCnString)
 
-        oldDBcn.Open()
+        Try
+            oldDBcn.Open()
 
-        '現在のDBテーブルとﾏｰｼﾞ元DBテーブルをマージしたテーブルを作成し取得する
-        strSQL = "SELECT * FROM " & wTbl & " PAGEINFO UNION ALL " _
-            & "SELECT * FROM [bridelia_" & Replace(OldDb, "]", "]]") & "].[dbo].[WORK_" & wTbl & "]"
+            '現在のDBテーブルとﾏｰｼﾞ元DBテーブルをマージしたテーブルを作成し取得する
+            strSQL = "SELECT * FROM " & wTbl & " PAGEINFO UNION ALL " _
+                & "SELECT * FROM [bridelia_" & Replace(OldDb, "]", "]]") & "].[dbo].[WORK_" & wTbl & "]"
 
 
-        ' UNION ALL returns every row of the current table and of WORK_<wTbl> in bridelia_<OldDb>,
-        ' duplicates included. Both databases must be on the server this connection reaches, and
-        ' the two tables need the same column count with compatible types in the same order. A
-        ' closing bracket is doubled so the name stays inside [ ].
-        Dim cmd As SqlCommand = New SqlCommand(strSQL, cn)
+            ' UNION ALL returns every row of the current table and of WORK_<wTbl> in bridelia_<OldDb>,
+            ' duplicates included. Both databases must be on the server this connection reaches, and
+            ' the two tables need the same column count with compatible types in the same order. A
+            ' closing bracket is doubled so the name stays inside [ ].
+            Dim cmd As SqlCommand = New SqlCommand(strSQL, cn)
 
-        cmd.CommandType = CommandType.Text
-        adp.SelectCommand = cmd
+            cmd.CommandType = CommandType.Text
+            adp.SelectCommand = cmd
 
-        adp.Fill(ds)
+            adp.Fill(ds)
 
-        dbConnect.CloseConnection()
-        oldDBcn.Close()
+        Finally
+            dbConnect.CloseConnection()
+            oldDBcn.Close()
+        End Try
 
         If ds.Tables("WTBL") Is Nothing Then
             Return Nothing
@@ -290,47 +292,50 @@ Public Class frmMargeDB
         Dim strNewCnString As String = GetConnectionString_WorkDB(NewDB)
 
         Dim cnNew As SqlConnection = New SqlConnection(strNewCnString)
-        cnNew.Open()
+        Try
+            cnNew.Open()
 
-        lngMargeRecordCount = 0
+            lngMargeRecordCount = 0
 
-        For Each oldDR In dt_marged.Rows
-            strSQLCol = "(PAGEID,PDATE"
-            ' Every value, PDATE included, is sent as a quoted literal, and the server converts it
-            ' to the column type.
-            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & oldDR.ItemArray(2) + "'"
-            ' Repaint every 2000 rows, because the loop runs on the UI thread and the label would
-            ' not update otherwise. With 4500 rows, the label shows 0, 2000 and 4000.
-            If (lngMargeRecordCount Mod 2000) = 0 Then
-                ToolStripStatusLabel1.Text = "ﾏｰｼﾞされたPAGEINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt_marged.Rows.Count.ToString & ") "
-                Me.Refresh()
-            End If
-
-            ' Column 0 is not copied, column 1 is the ID and column 2 the date. Columns 3 to
-            ' Length-3 become BDATA01 upward, and the last two columns are not copied. With 15
-            ' columns, indexes 3 to 12 fill BDATA01 to BDATA10.
-            For intCol = 3 To oldDR.ItemArray.Length - 3  'WPAGEINFOﾃｰﾌﾞﾙのﾃﾞｰﾀ部項目分ループ
-
-                'ﾃﾞｰﾀ部項目内に'文字が含まれている場合は''に変換してINSERT
-                If InStr(oldDR.ItemArray(intCol).ToString.Trim, "'") > 0 Then
-                    strReplace = ReplaceApostrophe(oldDR.ItemArray(intCol).ToString.Trim)
-                Else
-                    strReplace = oldDR.ItemArray(intCol).ToString.Trim
+            For Each oldDR In dt_marged.Rows
+                strSQLCol = "(PAGEID,PDATE"
+                ' Every value, PDATE included, is sent as a quoted literal, and the server converts it
+                ' to the column type.
+                strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & CDate(oldDR.ItemArray(2)).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'"
+                ' Repaint every 2000 rows, because the loop runs on the UI thread and the label would
+                ' not update otherwise. With 4500 rows, the label shows 0, 2000 and 4000.
+                If (lngMargeRecordCount Mod 2000) = 0 Then
+                    ToolStripStatusLabel1.Text = "ﾏｰｼﾞされたPAGEINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt_marged.Rows.Count.ToString & ") "
+                    Me.Refresh()
                 End If
-                strSQLCol = strSQLCol & ",PDATA" & Microsoft.VisualBasic.Right("00" & (intCol - 2).ToString, 2)
-                strSQLVal = strSQLVal & ",'" & strReplace & "'"
 
+                ' Column 0 is not copied, column 1 is the ID and column 2 the date. Columns 3 to
+                ' Length-3 become BDATA01 upward, and the last two columns are not copied. With 15
+                ' columns, indexes 3 to 12 fill BDATA01 to BDATA10.
+                For intCol = 3 To oldDR.ItemArray.Length - 3  'WPAGEINFOﾃｰﾌﾞﾙのﾃﾞｰﾀ部項目分ループ
+
+                    'ﾃﾞｰﾀ部項目内に'文字が含まれている場合は''に変換してINSERT
+                    If InStr(oldDR.ItemArray(intCol).ToString.Trim, "'") > 0 Then
+                        strReplace = ReplaceApostrophe(oldDR.ItemArray(intCol).ToString.Trim)
+                    Else
+                        strReplace = oldDR.ItemArray(intCol).ToString.Trim
+                    End If
+                    strSQLCol = strSQLCol & ",PDATA" & Microsoft.VisualBasic.Right("00" & (intCol - 2).ToString, 2)
+                    strSQLVal = strSQLVal & ",'" & strReplace & "'"
+
+                Next
+
+                strSQLIns = "INSERT INTO PAGEINFO " & strSQLCol & ") " & strSQLVal & ")"
+                cmdAdd = New SqlCommand(strSQLIns, cnNew)
+                cmdAdd.ExecuteNonQuery()
+                lngMargeRecordCount = lngMargeRecordCount + 1
             Next
 
-            strSQLIns = "INSERT INTO PAGEINFO " & strSQLCol & ") " & strSQLVal & ")"
-            cmdAdd = New SqlCommand(strSQLIns, cnNew)
-            cmdAdd.ExecuteNonQuery()
-            lngMargeRecordCount = lngMargeRecordCount + 1
-        Next
+            ErrMsgs.Add("    PAGEINFOﾃｰﾌﾞﾙに追加したﾏｰｼﾞﾚｺｰﾄﾞ件数:" & lngMargeRecordCount.ToString)
 
-        ErrMsgs.Add("    PAGEINFOﾃｰﾌﾞﾙに追加したﾏｰｼﾞﾚｺｰﾄﾞ件数:" & lngMargeRecordCount.ToString)
-
-        cnNew.Close()
+        Finally
+            cnNew.Close()
+        End Try
 
     End Function
 
@@ -363,7 +368,7 @@ Public Class frmMargeDB
 
         For Each oldDR In dt_marged.Rows
             strSQLCol = "(BOOKID,PDATE"
-            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & oldDR.ItemArray(2) + "'"
+            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & CDate(oldDR.ItemArray(2)).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'"
             If (lngMargeRecordCount Mod 2000) = 0 Then
                 ToolStripStatusLabel1.Text = "ﾏｰｼﾞされたBOOKINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt_marged.Rows.Count.ToString & ") "
                 Me.Refresh()
@@ -425,7 +430,7 @@ Public Class frmMargeDB
 
         For Each oldDR In dt_marged.Rows
             strSQLCol = "INSERT INTO ILLUSTINFO (PAGEID,PDATE,ILLUSTID,ILLUSTNAME,ILLUSTSRC,ILLUSTSIZE) "
-            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & oldDR.ItemArray(2) + "'"
+            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & CDate(oldDR.ItemArray(2)).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'"
             If (lngMargeRecordCount Mod 2000) = 0 Then
                 ToolStripStatusLabel1.Text = "ﾏｰｼﾞされたILLUSTINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt_marged.Rows.Count.ToString & ") "
                 Me.Refresh()
@@ -495,40 +500,45 @@ Public Class frmMargeDB
         '基準日時以降のWORK_PAGEINFOﾃﾞｰﾀ作成
         Dim dt As DataTable = GetDataTable(wDb, "BOOKINFO")
 
-        cn.Open()
-
-        lngMargeRecordCount = 0
-
-        For Each OldDr As DataRow In dt.Rows
-            strSQLCol = "(BOOKID,PDATE"
-            dt2 = CDate(OldDr.ItemArray(2))
-            dt2 = dt2.AddDays(intBackDay * (-1))
-
-            ' dt2 becomes text in the current culture's date format, and the server has to parse
-            ' that text back into PDATE.
-            strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2 & "'"
-            If (lngMargeRecordCount Mod 2000) = 0 Then
-                ToolStripStatusLabel1.Text = "WORK_BOOKINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
-                Me.Refresh()
-            End If
-
-            For intCol = 3 To OldDr.ItemArray.Length - 3  'ﾃﾞｰﾀ部項目分ループ
-
-                'ﾃﾞｰﾀ部項目内に'文字が含まれている場合は''に変換してINSERT
-                If InStr(OldDr.ItemArray(intCol).ToString.Trim, "'") > 0 Then
-                    strReplace = ReplaceApostrophe(OldDr.ItemArray(intCol).ToString.Trim)
-                Else
-                    strReplace = OldDr.ItemArray(intCol).ToString.Trim
-                End If
-                strSQLCol = strSQLCol & ",BDATA" & Microsoft.VisualBasic.Right("00" & (intCol - 2).ToString, 2)
-                strSQLVal = strSQLVal & ",'" & strReplace & "'"
-            Next
-            strSQLIns = "INSERT INTO WORK_BOOKINFO " & strSQLCol & ") " & strSQLVal & ")"
-            cmdAdd = New SqlCommand(strSQLIns, cn)
+        Try
+            cn.Open()
+            cmdAdd = New SqlCommand("DELETE FROM WORK_BOOKINFO", cn)
             cmdAdd.ExecuteNonQuery()
-            lngMargeRecordCount = lngMargeRecordCount + 1
-        Next
-        cn.Close()
+
+            lngMargeRecordCount = 0
+
+            For Each OldDr As DataRow In dt.Rows
+                strSQLCol = "(BOOKID,PDATE"
+                dt2 = CDate(OldDr.ItemArray(2))
+                dt2 = dt2.AddDays(intBackDay * (-1))
+
+                ' dt2 becomes text in the current culture's date format, and the server has to parse
+                ' that text back into PDATE.
+                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                If (lngMargeRecordCount Mod 2000) = 0 Then
+                    ToolStripStatusLabel1.Text = "WORK_BOOKINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
+                    Me.Refresh()
+                End If
+
+                For intCol = 3 To OldDr.ItemArray.Length - 3  'ﾃﾞｰﾀ部項目分ループ
+
+                    'ﾃﾞｰﾀ部項目内に'文字が含まれている場合は''に変換してINSERT
+                    If InStr(OldDr.ItemArray(intCol).ToString.Trim, "'") > 0 Then
+                        strReplace = ReplaceApostrophe(OldDr.ItemArray(intCol).ToString.Trim)
+                    Else
+                        strReplace = OldDr.ItemArray(intCol).ToString.Trim
+                    End If
+                    strSQLCol = strSQLCol & ",BDATA" & Microsoft.VisualBasic.Right("00" & (intCol - 2).ToString, 2)
+                    strSQLVal = strSQLVal & ",'" & strReplace & "'"
+                Next
+                strSQLIns = "INSERT INTO WORK_BOOKINFO " & strSQLCol & ") " & strSQLVal & ")"
+                cmdAdd = New SqlCommand(strSQLIns, cn)
+                cmdAdd.ExecuteNonQuery()
+                lngMargeRecordCount = lngMargeRecordCount + 1
+            Next
+        Finally
+            cn.Close()
+        End Try
     End Function
 
     Public Function UpdatePAGEINFOTableRegTime(wDb As String) As Integer
@@ -561,41 +571,46 @@ Public Class frmMargeDB
         '基準日時以降のWORK_PAGEINFOﾃﾞｰﾀ作成
         Dim dt As DataTable = GetDataTable(wDb, "PAGEINFO")
 
-        cn.Open()
-
-        lngMargeRecordCount = 0
-
-        For Each OldDr As DataRow In dt.Rows
-            strSQLCol = "(PAGEID,PDATE"
-            dt2 = CDate(OldDr.ItemArray(2))
-            dt2 = dt2.AddDays(intBackDay * (-1))
-
-            strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2 & "'"
-            If (lngMargeRecordCount Mod 2000) = 0 Then
-                ToolStripStatusLabel1.Text = "WORK_PAGEINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
-                Me.Refresh()
-            End If
-
-            ' The same layout as the BOOKINFO copy, but written to PDATAnn columns.
-            For intCol = 3 To OldDr.ItemArray.Length - 3  'ﾃﾞｰﾀ部項目分ループ
-
-                'ﾃﾞｰﾀ部項目内に'文字が含まれている場合は''に変換してINSERT
-                If InStr(OldDr.ItemArray(intCol).ToString.Trim, "'") > 0 Then
-                    strReplace = ReplaceApostrophe(OldDr.ItemArray(intCol).ToString.Trim)
-                Else
-                    strReplace = OldDr.ItemArray(intCol).ToString.Trim
-                End If
-                ' The column suffix is intCol - 2 padded to two digits: index 3 gives PDATA01 and
-                ' index 12 gives PDATA10.
-                strSQLCol = strSQLCol & ",PDATA" & Microsoft.VisualBasic.Right("00" & (intCol - 2).ToString, 2)
-                strSQLVal = strSQLVal & ",'" & strReplace & "'"
-            Next
-            strSQLIns = "INSERT INTO WORK_PAGEINFO " & strSQLCol & ") " & strSQLVal & ")"
-            cmdAdd = New SqlCommand(strSQLIns, cn)
+        Try
+            cn.Open()
+            cmdAdd = New SqlCommand("DELETE FROM WORK_PAGEINFO", cn)
             cmdAdd.ExecuteNonQuery()
-            lngMargeRecordCount = lngMargeRecordCount + 1
-        Next
-        cn.Close()
+
+            lngMargeRecordCount = 0
+
+            For Each OldDr As DataRow In dt.Rows
+                strSQLCol = "(PAGEID,PDATE"
+                dt2 = CDate(OldDr.ItemArray(2))
+                dt2 = dt2.AddDays(intBackDay * (-1))
+
+                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                If (lngMargeRecordCount Mod 2000) = 0 Then
+                    ToolStripStatusLabel1.Text = "WORK_PAGEINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
+                    Me.Refresh()
+                End If
+
+                ' The same layout as the BOOKINFO copy, but written to PDATAnn columns.
+                For intCol = 3 To OldDr.ItemArray.Length - 3  'ﾃﾞｰﾀ部項目分ループ
+
+                    'ﾃﾞｰﾀ部項目内に'文字が含まれている場合は''に変換してINSERT
+                    If InStr(OldDr.ItemArray(intCol).ToString.Trim, "'") > 0 Then
+                        strReplace = ReplaceApostrophe(OldDr.ItemArray(intCol).ToString.Trim)
+                    Else
+                        strReplace = OldDr.ItemArray(intCol).ToString.Trim
+                    End If
+                    ' The column suffix is intCol - 2 padded to two digits: index 3 gives PDATA01 and
+                    ' index 12 gives PDATA10.
+                    strSQLCol = strSQLCol & ",PDATA" & Microsoft.VisualBasic.Right("00" & (intCol - 2).ToString, 2)
+                    strSQLVal = strSQLVal & ",'" & strReplace & "'"
+                Next
+                strSQLIns = "INSERT INTO WORK_PAGEINFO " & strSQLCol & ") " & strSQLVal & ")"
+                cmdAdd = New SqlCommand(strSQLIns, cn)
+                cmdAdd.ExecuteNonQuery()
+                lngMargeRecordCount = lngMargeRecordCount + 1
+            Next
+        Finally
+            cn.Close()
+        End Try
     End Function
     Public Function UpdateILLUSTINFOTableRegTime(wDb As String) As Integer
         Dim strSQLCol As String
@@ -627,40 +642,45 @@ Public Class frmMargeDB
         '基準日時以降のILLUSTINFOテーブルのﾚｺｰﾄﾞ取得
         Dim dt As DataTable = GetDataTable(wDb, "ILLUSTINFO")
 
-        cn.Open()
-
-        lngMargeRecordCount = 0
-
-        For Each OldDr As DataRow In dt.Rows
-
-            strSQLCol = "INSERT INTO WORK_ILLUSTINFO (PAGEID,PDATE,ILLUSTID,ILLUSTNAME,ILLUSTSRC,ILLUSTSIZE) "
-            dt2 = CDate(OldDr.ItemArray(2))
-
-            dt2 = dt2.AddDays(intBackDay * (-1))
-
-            strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2 & "'"
-            If (lngMargeRecordCount Mod 2000) = 0 Then
-                ToolStripStatusLabel1.Text = "WORK_ILLUSTINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
-                Me.Refresh()
-            End If
-            ' Values go to the six fixed columns by position, so the table's column order must
-            ' match that list.
-            For intCol = 3 To OldDr.ItemArray.Length - 1
-                'ﾃﾞｰﾀ部項目内に'文字が含まれている場合は''に変換してINSERT
-                If InStr(OldDr.ItemArray(intCol).ToString.Trim, "'") > 0 Then
-                    strReplace = ReplaceApostrophe(OldDr.ItemArray(intCol).ToString.Trim)
-                Else
-                    strReplace = OldDr.ItemArray(intCol).ToString.Trim
-                End If
-                strSQLVal = strSQLVal & ",'" & strReplace & "'"
-
-            Next
-            strSQLIns = strSQLCol & strSQLVal & ")"
-            cmdAdd = New SqlCommand(strSQLIns, cn)
+        Try
+            cn.Open()
+            cmdAdd = New SqlCommand("DELETE FROM WORK_ILLUSTINFO", cn)
             cmdAdd.ExecuteNonQuery()
-            lngMargeRecordCount = lngMargeRecordCount + 1
-        Next
-        cn.Close()
+
+            lngMargeRecordCount = 0
+
+            For Each OldDr As DataRow In dt.Rows
+
+                strSQLCol = "INSERT INTO WORK_ILLUSTINFO (PAGEID,PDATE,ILLUSTID,ILLUSTNAME,ILLUSTSRC,ILLUSTSIZE) "
+                dt2 = CDate(OldDr.ItemArray(2))
+
+                dt2 = dt2.AddDays(intBackDay * (-1))
+
+                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                If (lngMargeRecordCount Mod 2000) = 0 Then
+                    ToolStripStatusLabel1.Text = "WORK_ILLUSTINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
+                    Me.Refresh()
+                End If
+                ' Values go to the six fixed columns by position, so the table's column order must
+                ' match that list.
+                For intCol = 3 To OldDr.ItemArray.Length - 1
+                    'ﾃﾞｰﾀ部項目内に'文字が含まれている場合は''に変換してINSERT
+                    If InStr(OldDr.ItemArray(intCol).ToString.Trim, "'") > 0 Then
+                        strReplace = ReplaceApostrophe(OldDr.ItemArray(intCol).ToString.Trim)
+                    Else
+                        strReplace = OldDr.ItemArray(intCol).ToString.Trim
+                    End If
+                    strSQLVal = strSQLVal & ",'" & strReplace & "'"
+
+                Next
+                strSQLIns = strSQLCol & strSQLVal & ")"
+                cmdAdd = New SqlCommand(strSQLIns, cn)
+                cmdAdd.ExecuteNonQuery()
+                lngMargeRecordCount = lngMargeRecordCount + 1
+            Next
+        Finally
+            cn.Close()
+        End Try
     End Function
 
     Public Function GetBackDays(wDateTime1 As DateTime, wDateTime2 As DateTime) As Integer
@@ -718,7 +738,8 @@ Public Class frmMargeDB
         cn.Open()
 
         ' A row comes back only when a user table with that name exists.
-        Dim cmd As SqlCommand = New SqlCommand("select * from sysobjects where ID = object_id('WPAGEINFO1') and ObjectProperty(ID,'IsUserTable')=1", cn)
+        Dim cmd As SqlCommand = New SqlCommand("select * from sysobjects where ID = object_id(@tbl) and ObjectProperty(ID,'IsUserTable')=1", cn)
+        cmd.Parameters.AddWithValue("@tbl", wTbl)
         cmd.CommandType = CommandType.Text
         adp.SelectCommand = cmd
 

@@ -84,9 +84,11 @@ Public Class MergeTests
         f.TextBoxOldDb.Text = "OLD"
         f.TextBoxNewDB.Text = "MERGE"
         f.DateTimePicker.Value = New Date(2000, 1, 1)
+        ' A second work-table run before merging must not copy the rows twice.
+        Press(f.ButtonCreateWorkTable)
         Press(f.ButtonCreateWorkTable)
         Press(f.ButtonMargeDB)
-        Assert.Equal(2, Messages.Count)
+        Assert.Equal(3, Messages.Count)
 
         Dim rows As DataTable = Query("SELECT * FROM PAGEINFO")
         Dim merged As DataRow = rows.Select("PAGEID='" & page & "'").Single
