@@ -486,9 +486,9 @@ Public Class frmSVGDivideTextNode
                         Return -2
                     Case Else
                         If basPublisher.CmdLine Then
-                            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(wErrNo))
+                            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & wErrNo.ToString)
                         Else
-                            MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(wErrNo), vbCritical, My.Resources.AP_Error)
+                            MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & wErrNo.ToString, vbCritical, My.Resources.AP_Error)
                         End If
                         Return wErrNo
                 End Select
