@@ -121,9 +121,9 @@ Public Class frmCreatePages
 
                     Case Else                                   'ｴﾗｰ
                         If CmdLine Then
-                            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(wresult))
+                            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & wresult.ToString)
                         Else
-                            MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(wresult), MsgBoxStyle.Critical, My.Resources.AP_Error)
+                            MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & wresult.ToString, MsgBoxStyle.Critical, My.Resources.AP_Error)
                         End If
                         Return wresult                          '処理中止
                 End Select
