@@ -169,9 +169,9 @@ Public Class frmCreateJALVOTECBooks
                         Return -2
                     Case Else
                         If CmdLine = True Then
-                            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(ivRc))
+                            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & ivRc.ToString)
                         Else
-                            MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & Err.Description(ivRc), MsgBoxStyle.Critical, My.Resources.AP_Error)
+                            MsgBox(My.Resources.AP_IndexFolderLoadError & My.Resources.AP_C & ivRc.ToString, MsgBoxStyle.Critical, My.Resources.AP_Error)
                         End If
                         Return ivRc
                 End Select
