@@ -125,8 +125,8 @@ Partial Public Class frmHotLinkSet
 
         ButtonGetNoImageFile.Text = My.Resources.Resources.AP_Ref
         LabelNoImageFile.Text = My.Resources.Resources.frmHotLinkLabelNoImageFileName
-        CheckBoxLostIllust.Text = My.Resources.Resources.frmHotLinkLabelCheckNoIllust
-        CheckBoxNoIllust.Text = My.Resources.Resources.frmHotLinkLabelCheckLostIllust
+        CheckBoxLostIllust.Text = My.Resources.Resources.frmHotLinkLabelCheckLostIllust
+        CheckBoxNoIllust.Text = My.Resources.Resources.frmHotLinkLabelCheckNoIllust
         CheckBoxNoDatePLFolder.Text = My.Resources.Resources.frmHotLinkLabelCheckNoDatePLFolder
         CheckBoxNoDateINDEXFolder.Text = My.Resources.Resources.frmHotLinkLabelCheckNoDateINDEXFolder
 
