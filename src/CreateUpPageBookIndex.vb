@@ -424,7 +424,7 @@ Public Class CreateUpPageBookIndex
             For Each pageG In pageL
                 PGID = ReplaceApostrophe(pageG.GetAttribute(IDAtr))
                 PGINFtable = "(PAGEID,PDATE"
-                PGIensoh = "VALUES('" & PGID & "','" & RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                PGIensoh = "VALUES('" & PGID & "','" & SqlDateText(RegDateTime) & "'"
                 Dim PCnt As Integer = 1
                 DfNode = pageG.ChildNodes
                 For Each DfT In DeFXml.PageDefitems
@@ -510,7 +510,7 @@ Public Class CreateUpPageBookIndex
                     If IllustName.Trim.Length > 0 Then      ' Var 2.4.1 illust none page skip 2015/03/04
                         ReDim Preserve ILLUstquery(cnt)
                         ILLUstquery(cnt) = "INSERT INTO ILLUSTINFO (PAGEID,PDATE,ILLUSTID,ILLUSTNAME,ILLUSTSRC,ILLUSTSIZE) " & _
-                                           "VALUES('" & PageID & "','" & RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & ReplaceApostrophe(IllustID) & "','" & _
+                                           "VALUES('" & PageID & "','" & SqlDateText(RegDateTime) & "','" & ReplaceApostrophe(IllustID) & "','" & _
                                             ReplaceApostrophe(IllustName) & "','" & _
                                             ReplaceApostrophe(IllustSRC) & "','" & ReplaceApostrophe(IllustSize) & "')"
                         cnt += 1
@@ -598,7 +598,7 @@ Public Class CreateUpPageBookIndex
             For Each pageG In pageL
                 PGID = ReplaceApostrophe(pageG.GetAttribute(IDAtr))
                 PGINFtable = "(PAGEID,PDATE"
-                PGIensoh = "VALUES('" & PGID & "','" & RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                PGIensoh = "VALUES('" & PGID & "','" & SqlDateText(RegDateTime) & "'"
                 Dim PCnt As Integer = 1
                 DfNode = pageG.ChildNodes
                 For Each DfT In DeFXml.PageDefitems
@@ -671,7 +671,7 @@ Public Class CreateUpPageBookIndex
                     If IllustName.Trim.Length > 0 Then
                         ReDim Preserve ILLUstquery(cnt)
                         ILLUstquery(cnt) = "INSERT INTO WILLUSTINFO (PAGEID,PDATE,ILLUSTID,ILLUSTNAME,ILLUSTSRC,ILLUSTSIZE) " & _
-                                           "VALUES('" & PageID & "','" & RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & ReplaceApostrophe(IllustID) & "','" & _
+                                           "VALUES('" & PageID & "','" & SqlDateText(RegDateTime) & "','" & ReplaceApostrophe(IllustID) & "','" & _
                                             ReplaceApostrophe(IllustName) & "','" & _
                                             ReplaceApostrophe(IllustSRC) & "','" & ReplaceApostrophe(IllustSize) & "')"
                         cnt += 1

@@ -303,7 +303,7 @@ Public Class OptionList
                     End If
 
                     SubValues = "(ODATE,OPTIONCODE,OPTIONTYPE,PNUM,TAG,DATA1,DATA2"
-                    VLU = "VALUES('" + RegDateTime.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "','" + Replace(frec(0), "'", "''") + "','" + Replace(frec(1), "'", "''") + "','" + Replace(frec(2), "'", "''") + "','" + Replace(frec(3), "'", "''") + "','" + Replace(frec(4), "'", "''") + "','" + Replace(frec(5), "'", "''") + "'"
+                    VLU = "VALUES('" + SqlDateText(RegDateTime) + "','" + Replace(frec(0), "'", "''") + "','" + Replace(frec(1), "'", "''") + "','" + Replace(frec(2), "'", "''") + "','" + Replace(frec(3), "'", "''") + "','" + Replace(frec(4), "'", "''") + "','" + Replace(frec(5), "'", "''") + "'"
 
                     ReDim Preserve SC(ArrayCNT)
                     SC(ArrayCNT) = "INSERT INTO OPTIONDEFINFO " + SubValues + ")" + " " + VLU + ")"

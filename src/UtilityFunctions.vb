@@ -21,6 +21,14 @@ Public Class UtilityFunctions
         WriteMessageToLogAndScreen(BLANK_STRING, TextBoxObj, myForm, ErrMsgs)
     End Sub
 
+    ''' <summary>
+    ''' A date and time as text for a SQL literal, read the same way by the server under any machine
+    ''' culture. The page and illustration rows of one run must get the same text.
+    ''' </summary>
+    Public Shared Function SqlDateText(value As Date) As String
+        Return value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Delegate Sub SetTextCallback(ByVal [text] As String, ByRef TextBoxObj As TextBox, ByRef myForm As Form)
 
     ''' <summary>

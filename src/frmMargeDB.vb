@@ -301,7 +301,7 @@ Public Class frmMargeDB
                 strSQLCol = "(PAGEID,PDATE"
                 ' Every value, PDATE included, is sent as a quoted literal, and the server converts it
                 ' to the column type.
-                strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & CDate(oldDR.ItemArray(2)).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'"
+                strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & SqlDateText(CDate(oldDR.ItemArray(2))) + "'"
                 ' Repaint every 2000 rows, because the loop runs on the UI thread and the label would
                 ' not update otherwise. With 4500 rows, the label shows 0, 2000 and 4000.
                 If (lngMargeRecordCount Mod 2000) = 0 Then
@@ -368,7 +368,7 @@ Public Class frmMargeDB
 
         For Each oldDR In dt_marged.Rows
             strSQLCol = "(BOOKID,PDATE"
-            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & CDate(oldDR.ItemArray(2)).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'"
+            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & SqlDateText(CDate(oldDR.ItemArray(2))) + "'"
             If (lngMargeRecordCount Mod 2000) = 0 Then
                 ToolStripStatusLabel1.Text = "ﾏｰｼﾞされたBOOKINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt_marged.Rows.Count.ToString & ") "
                 Me.Refresh()
@@ -430,7 +430,7 @@ Public Class frmMargeDB
 
         For Each oldDR In dt_marged.Rows
             strSQLCol = "INSERT INTO ILLUSTINFO (PAGEID,PDATE,ILLUSTID,ILLUSTNAME,ILLUSTSRC,ILLUSTSIZE) "
-            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & CDate(oldDR.ItemArray(2)).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'"
+            strSQLVal = "VALUES('" & ReplaceApostrophe(oldDR.ItemArray(1).ToString.Trim) & "','" & SqlDateText(CDate(oldDR.ItemArray(2))) + "'"
             If (lngMargeRecordCount Mod 2000) = 0 Then
                 ToolStripStatusLabel1.Text = "ﾏｰｼﾞされたILLUSTINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt_marged.Rows.Count.ToString & ") "
                 Me.Refresh()
@@ -514,7 +514,7 @@ Public Class frmMargeDB
 
                 ' dt2 becomes text in the current culture's date format, and the server has to parse
                 ' that text back into PDATE.
-                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & SqlDateText(dt2) & "'"
                 If (lngMargeRecordCount Mod 2000) = 0 Then
                     ToolStripStatusLabel1.Text = "WORK_BOOKINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
                     Me.Refresh()
@@ -583,7 +583,7 @@ Public Class frmMargeDB
                 dt2 = CDate(OldDr.ItemArray(2))
                 dt2 = dt2.AddDays(intBackDay * (-1))
 
-                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & SqlDateText(dt2) & "'"
                 If (lngMargeRecordCount Mod 2000) = 0 Then
                     ToolStripStatusLabel1.Text = "WORK_PAGEINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
                     Me.Refresh()
@@ -656,7 +656,7 @@ Public Class frmMargeDB
 
                 dt2 = dt2.AddDays(intBackDay * (-1))
 
-                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & dt2.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                strSQLVal = "VALUES('" & ReplaceApostrophe(OldDr.ItemArray(1).ToString.Trim) & "','" & SqlDateText(dt2) & "'"
                 If (lngMargeRecordCount Mod 2000) = 0 Then
                     ToolStripStatusLabel1.Text = "WORK_ILLUSTINFOﾃﾞｰﾀの出力(" & lngMargeRecordCount.ToString & "/" & dt.Rows.Count.ToString & ") "
                     Me.Refresh()
