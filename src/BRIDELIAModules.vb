@@ -35,8 +35,8 @@ Public Class VBStrings
             Dim RetStr As String = ""
             ' Locale &H411 makes StrConv use Japanese rules, so full-width letters become
             ' half-width and hiragana become half-width katakana before the length cut.
-            ConvStr = StrConv(JAStr, VbStrConv.Narrow Or VbStrConv.Katakana, &H411)
-            For i As Integer = 1 To ConvStr.Trim.Length
+            ConvStr = StrConv(JAStr, VbStrConv.Narrow Or VbStrConv.Katakana, &H411).Trim
+            For i As Integer = 1 To ConvStr.Length
                 Select Case Mid(ConvStr, i, 1)
                     Case ";" : RetStr = RetStr & "_"
                     Case Chr(&H22) : RetStr = RetStr & "_"
@@ -65,8 +65,8 @@ Public Class VBStrings
         Try
             Dim ConvStr As String = ""
             Dim RetStr As String = ""
-            ConvStr = StrConv(JAStr, VbStrConv.Narrow Or VbStrConv.Katakana, &H411)
-            For i As Integer = 1 To ConvStr.Trim.Length
+            ConvStr = StrConv(JAStr, VbStrConv.Narrow Or VbStrConv.Katakana, &H411).Trim
+            For i As Integer = 1 To ConvStr.Length
                 Select Case Mid(ConvStr, i, 1)
                     Case ";" : RetStr = RetStr & "_"
                     Case Chr(&H22) : RetStr = RetStr & "_"
@@ -127,8 +127,8 @@ Public Class VBStrings
         Dim wi As Integer
         Dim wstr As String = ""
         If wID.Trim.Length > 0 Then
-
-            For wi = 1 To wID.Trim.Length
+            wID = wID.Trim
+            For wi = 1 To wID.Length
                 If Mid(wID, wi, 1) Like "[-_0-9a-zA-Z]" Then
                     wstr = wstr & Mid(wID, wi, 1)
                 Else

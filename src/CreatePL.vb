@@ -1049,6 +1049,7 @@ returnErr:
                                 If wNoImageFile.Exists Then
                                     ReDim Preserve wFiles(wCount4)
                                     wFiles(wCount4) = wNoImageFile
+                                    wCount4 += 1
                                     ErrMsgs.add(My.Resources.AP_Info & My.Resources.AP_C & My.Resources.modCreatePL_012 & My.Resources.modCreatePL_025 & My.Resources.AP_PleaseCheck)
                                 Else
                                     ErrMsgs.add(My.Resources.AP_Info & My.Resources.AP_C & My.Resources.modCreatePL_012 & My.Resources.modCreatePL_026 & My.Resources.AP_PleaseCheck)
@@ -2328,7 +2329,7 @@ returnErr:
                                     Next
                                 Else
                                     For wIDXL = 1 To wDATA2.Length - wDATA1.Length
-                                        wDATA2 = " " & wDATA2
+                                        wDATA1 = " " & wDATA1
                                     Next
                                 End If
                             End If
@@ -2577,9 +2578,9 @@ returnErr:
                 Dim wRC As Integer
                 For wCount = 0 To PdfFileInfo.Length - 1
                     If PdfFileInfo(wCount) IsNot Nothing Then
-                        ' Only the file name is passed on, so SavePdfFile looks the PDF up again
-                        ' in PDFFolderList only. A PDF that SearchPDFForFolderBook found in
-                        ' BookPublisherInDI is not copied from there.
+                        ' Only the file name is passed on, so SavePdfFile looks the PDF up again,
+                        ' in BookPublisherInDI first for a folder book, as SearchPDFForFolderBook
+                        ' does, then in PDFFolderList.
                         wRC = SavePdfFile(PdfFileInfo(wCount).Name, PLXmlSaveDI.FullName & "\" & PageID & "_" & wFileSeqNo.ToString & ".pdf")
                         wFileSeqNo += 1
                     End If
@@ -2603,6 +2604,10 @@ returnErr:
 
         Dim wStr As String = ""
         Try
+            If wBookPublisher AndAlso IO.File.Exists(wBookPublisherInDI.FullName & "\" & wFilename) Then
+                FileCopy(wBookPublisherInDI.FullName & "\" & wFilename, pdfFileName)
+                Return 0
+            End If
             For wCount = 0 To HotLinkConfig.PDFFolderList.Length - 1
                 If Not HotLinkConfig.PDFFolderList(wCount) = "" Then
                     Dim wSVGDI As DirectoryInfo

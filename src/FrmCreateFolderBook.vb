@@ -344,6 +344,7 @@ Public Class FrmCreateFolderBook
         Try
             Dim result As Integer
             Dim count As Integer
+            Dim bookFailed As Boolean = False
             RegDateAndTime = DateTime.Now
             result = AddHeaderMessages()
             If Folders = True Then
@@ -356,7 +357,7 @@ Public Class FrmCreateFolderBook
                     wInDI = wDI
                     ' The total is re-read from disk on every pass. It only matches the loop count
                     ' while the subfolders do not change during the run.
-                    result = CreateBook(count, InDI.GetDirectories().Length)
+                    If CreateBook(count, InDI.GetDirectories().Length) <> 0 Then bookFailed = True
                     count += 1
                 Next
                 ErrMsgs.Add("")
@@ -371,14 +372,14 @@ Public Class FrmCreateFolderBook
                 ' In single-book mode the source folder itself is the book. Its Error.txt
                 ' therefore sits among the inputs, which is why ArrangeInFolder skips that name.
                 wInDI = InDI
-                result = CreateBook(1, 1)
+                If CreateBook(1, 1) <> 0 Then bookFailed = True
                 result = CreateErrorLog()
                 'clear
                 result = ErrMsgs.Clear
 
             End If
             Dim ms As DialogResult
-            If result = 0 Then
+            If result = 0 AndAlso Not bookFailed Then
                 ms = MessageBox.Show("ﾌｫﾙﾀﾞ単位ﾌﾞｯｸの作成処理が終了しました。ｴﾗｰﾛｸﾞを表示しますか？", "bridelia Publisher", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             Else
                 ms = MessageBox.Show("ﾌｫﾙﾀﾞ単位ﾌﾞｯｸの作成処理が終了しましたが、処理中にｴﾗｰが発生しました。ｴﾗｰﾛｸﾞを表示しますか？", "bridelia Publisher", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
@@ -572,6 +573,7 @@ Public Class FrmCreateFolderBook
                         End If
                     Loop
                 End If
+                iFile.Close()
 
                 ' Pages enter the index in index.txt order, not file order. Pages missing from
                 ' index.txt are left out.
@@ -614,6 +616,7 @@ Public Class FrmCreateFolderBook
                 ErrMsgs.Add("------------------------------------------------")
             End If
         Catch ex As Exception
+            ErrMsgs.Add(My.Resources.AP_Error & My.Resources.AP_C & ex.Message)
             Return -1
         End Try
 

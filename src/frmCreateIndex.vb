@@ -114,6 +114,9 @@ Public Class frmCreateIndex
 
         Try
             CFlg = False
+            ' Only the backup folder that this test run makes is removed afterwards, never an
+            ' earlier Execute's.
+            BackUpIdxDI = Nothing
             If HotLinkConfig.MultiPublisher = False Then
                 Dim db As New brideliaDbConnection
                 Dim ret As Integer
@@ -285,6 +288,8 @@ Public Class frmCreateIndex
         Try
             Dim ret As Integer
 
+            ' A fresh message list for each run, made before the definition warning is added.
+            ErrMsgs = New ErrMessages
             DeFXml = New DefinitionXML
             DeFXml.DefinitionFileInfo = New FileInfo(HotLinkConfig.PLDefinitionXML)
             ret = DeFXml.LoadDefinitionFile()
@@ -446,10 +451,7 @@ Public Class frmCreateIndex
             Dim zf As Integer
             Dim Zipbase As String
 
-            ' A fresh message list is created for each run. It must exist before AddFirstMessages,
-            ' which writes into it.
-            ErrMsgs = New ErrMessages
-
+            ' CheckDF made this run's message list, which AddFirstMessages writes into.
             'メッセージテキストボックスへ先頭メッセージをセット
             ret = AddFirstMessages()
 
@@ -580,7 +582,7 @@ Public Class frmCreateIndex
                                     For Each sfl In fl
                                         ' Added files go into each book's own subfolder. File.Copy
                                         ' does not overwrite, so an existing file of the same name
-                                        ' throws here and is caught by the outer Catch.
+                                        ' throws here; the outer Catch logs it and stops the run.
                                         File.Copy(sfl, BookDI.FullName & "\" & wBookKey & "\" & Path.GetFileName(sfl))
                                     Next
                                 End If
@@ -668,6 +670,9 @@ Public Class frmCreateIndex
             ' The messages are cleared only after CreateErrorLog has written them out.
             ret = ErrMsgs.Clear
         Catch ex As Exception
+            WriteMessageToLogAndScreen(My.Resources.AP_Error + My.Resources.AP_C + ex.Message, TextBoxLogMessage, Me, ErrMsgs)
+            CreateErrorLog()
+            Return (-1)
         End Try
 
     End Function
@@ -722,8 +727,6 @@ Public Class frmCreateIndex
             Dim wBookKey As String
             Dim PLDIFI As FileInfo
             Dim msg As String
-
-            ErrMsgs = New ErrMessages
 
             ret = AddFirstMessages()
 

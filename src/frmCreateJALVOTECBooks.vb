@@ -259,7 +259,7 @@ Public Class frmCreateJALVOTECBooks
         ivRc = HotLinkConfig.LoadINIFile()
 
         ' Created at form load so that LoadBrideliaINIFile can log in command-line mode before any
-        ' run. CreateJALVOTECBooks replaces it with an empty one for each run.
+        ' run. CheckDF replaces it with an empty one for each run.
         ErrMsgs = New ErrMessages
 
 
@@ -560,6 +560,8 @@ Public Class frmCreateJALVOTECBooks
         ' below -2 stop.
         Dim ivRc As Integer
         Try
+            ' A fresh message list for each run, made before the definition warning is added.
+            ErrMsgs = New ErrMessages
             DeFXml = New DefinitionXML
             DeFXml.DefinitionFileInfo = New FileInfo(HotLinkConfig.PLDefinitionXML)
             ivRc = DeFXml.LoadDefinitionFile()
@@ -768,16 +770,15 @@ Public Class frmCreateJALVOTECBooks
     ' 備考  : 
     '------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------
     Private Function CreateJALVOTECBooks() As Integer
-        ' Runs one publish: a fresh log, one timestamped output folder, one CreateIndex per book,
-        ' then Error.txt. A failure in one book is logged, and the next book still runs.
+        ' Runs one publish: the log that CheckDF began, one timestamped output folder, one
+        ' CreateIndex per book, then Error.txt. A failure in one book is logged, and the next book
+        ' still runs.
         Dim ivRc As Integer
         Dim BookCount As String   '今の処理ブック全体数
         Dim BookNo As String  '今の処理ブック番目
 
         Try
-            'エラーオブジェクト作成
-            ErrMsgs = New ErrMessages
-
+            ' CheckDF made this run's message list.
             ivRc = AddHeaderMessages()
 
             ivRc = AddFirstMessages()
@@ -1022,8 +1023,8 @@ Public Class frmCreateJALVOTECBooks
     Private Function GetPLFI() As Integer
         ' Sorts the .txt files of PLDI by the last underscore-separated part of the name before
         ' the first dot, compared in upper case. "P01_LINKLIST.txt" goes to LLFI, "P01_SN.txt" to
-        ' SNFI, and "P01.txt" and "P01_A.txt" to PLFI. Results are appended to the form-level
-        ' arrays. Returns -1 when no parts list is found.
+        ' SNFI, and "P01.txt" and "P01_A.txt" to PLFI. The form-level arrays are emptied first,
+        ' so no file of an earlier book stays in them. Returns -1 when no parts list is found.
         Dim lPLFI As FileInfo
         Dim LLIx, SNIx, PLIx As Integer
         Dim PLFIList() As FileInfo
@@ -1035,6 +1036,9 @@ Public Class frmCreateJALVOTECBooks
             LLIx = 0
             SNIx = 0
             PLIx = 0
+            PLFI = New FileInfo() {}
+            LLFI = Nothing
+            SNFI = Nothing
             PLFIList = PLDI.GetFiles()
             For Each lPLFI In PLFIList
                 If StrConv(lPLFI.Extension, vbLowerCase) = ".txt" Then

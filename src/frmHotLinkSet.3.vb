@@ -91,10 +91,15 @@ Partial Public Class frmHotLinkSet
         sr.Close()
         Dim ret As Integer
         ' If the settings file is empty, the current form values are written even on cancel, so
-        ' the file is not left without link settings.
+        ' the file is not left without link settings. A value that does not convert is reported
+        ' as on OK, and the dialog still closes.
         If BrideliaConfig.Trim().Length = 0 Then
-            ret = Me.SetHotLinkConfigration()
-            ret = Me.HotLinkConfig.UpdateINIFile()
+            Try
+                ret = Me.SetHotLinkConfigration()
+                ret = Me.HotLinkConfig.UpdateINIFile()
+            Catch ex As Exception
+                MsgBox(My.Resources.frmHotLink_005 & Err.Description, MsgBoxStyle.Exclamation, My.Resources.Ap_HotLinkSetting)
+            End Try
         End If
         ' The configuration is dropped before closing, so nothing entered here outlives the dialog
         ' unless it was written above.
@@ -255,7 +260,7 @@ errPrc:
                 .Marge = False
             End If
             ' Both margins are converted even when CheckBoxMarge is off. A non-numeric entry
-            ' throws here, and the OK handler's Catch reports it.
+            ' throws here, and the OK and Cancel handlers' Catch reports it.
             .MargeRangeX = CSng(Me.TextBoxMargeRangeX.Text) 'ミリ
             .MargeRangeY = CSng(Me.TextBoxMargeRangeY.Text) 'ミリ
             .DelimiterCharacters = Me.TextBoxDelimiterCharacters.Text

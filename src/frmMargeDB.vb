@@ -152,7 +152,7 @@ Public Class frmMargeDB
 
         Dim dbConnect As New brideliaDbConnection
 
-        ' The current table is read through the connection configured in the INI, not through the
+        ' The work table is read through the connection configured in the INI, not through the
         ' database typed in TextBoxNewDB.
         Dim cn As SqlConnection = dbConnect.GetOpenedConnectionUsingBrideliaINI
 
@@ -168,15 +168,14 @@ Public Class frmMargeDB
         Try
             oldDBcn.Open()
 
-            '現在のDBテーブルとﾏｰｼﾞ元DBテーブルをマージしたテーブルを作成し取得する
-            strSQL = "SELECT * FROM " & wTbl & " PAGEINFO UNION ALL " _
-                & "SELECT * FROM [bridelia_" & Replace(OldDb, "]", "]]") & "].[dbo].[WORK_" & wTbl & "]"
+            'ﾏｰｼﾞ元DBのWORKテーブルを取得する
+            strSQL = "SELECT * FROM [bridelia_" & Replace(OldDb, "]", "]]") & "].[dbo].[WORK_" & wTbl & "]"
 
 
-            ' UNION ALL returns every row of the current table and of WORK_<wTbl> in bridelia_<OldDb>,
-            ' duplicates included. Both databases must be on the server this connection reaches, and
-            ' the two tables need the same column count with compatible types in the same order. A
-            ' closing bracket is doubled so the name stays inside [ ].
+            ' Only the rows of WORK_<wTbl> in bridelia_<OldDb> are read, since the current table's own
+            ' rows are already in it. Both databases must be on the server this connection reaches,
+            ' and WORK_<wTbl> needs the current table's columns in the same order. A closing bracket
+            ' is doubled so the name stays inside [ ].
             Dim cmd As SqlCommand = New SqlCommand(strSQL, cn)
 
             cmd.CommandType = CommandType.Text

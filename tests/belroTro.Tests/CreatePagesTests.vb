@@ -6,28 +6,35 @@ Imports Res = belroTro.My.Resources.Resources
 ''' input, with MultiPublisher off so that it writes to the SQL Server stand-in.
 ''' </summary>
 Public Class CreatePagesRun
-    Public ReadOnly Dir, PageA, PageB, Output As String
+    Public ReadOnly Dir, PageA, PageB, PageC, Output As String
     Public ReadOnly PageInfo, IllustInfo, LinkListInfo As DataTable
 
     Public Sub New()
         Dir = NewWorkFolder()
         PageA = NewPageId("PA")
         PageB = NewPageId("PB")
+        PageC = NewPageId("PC")
         Dim pl As String = Path.Combine(Dir, "PL"), ill As String = Path.Combine(Dir, "ill"), book As String = Path.Combine(Dir, "book")
         Directory.CreateDirectory(pl) : Directory.CreateDirectory(ill) : Directory.CreateDirectory(book)
         File.WriteAllText(Path.Combine(Dir, "def.xml"), Definition)
         WriteLines(Path.Combine(pl, PageA & ".txt"), PageA & "|エンジン|Engine|" & PageA & ".svg", "1|A-100|ボルト", "2|B-200|ナット")
         WriteLines(Path.Combine(pl, PageA & "_LINKLIST.txt"), "LinkParts|A-100||BOOK9|P999|1|1")
-        WriteLines(Path.Combine(pl, PageA & "_OPTION.txt"), "COLOR|OPTION|A-100||RED|赤")
+        WriteLines(Path.Combine(pl, PageA & "_OPTION.txt"), "COLOR|OPTION|A-100||RED|赤", "SERIAL|RANGE|A-100||5|100")
         WriteLines(Path.Combine(pl, PageB & ".txt"), PageB & "|燃料|Fuel|" & PageB & ".svg|" & PageB & ".pdf",
                    "HOTLINKSET|1|5|N|||-|[0-9]||", "1|C-300|ホース", "AB|D-400|クランプ")
         WriteSvg(Path.Combine(ill, PageA & ".svg"), "1", "2", "3", "<tspan x=""0"" y=""5"">UPPER</tspan><tspan x=""0"" y=""17"">LOWER</tspan>")
         WriteSvg(Path.Combine(ill, PageB & ".svg"), "1", "AB")
         File.WriteAllText(Path.Combine(ill, PageB & ".pdf"), "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
+        ' Page C names a missing illustration before one that is found.
+        WriteLines(Path.Combine(pl, PageC & ".txt"), PageC & "|座金|Washer|lost.svg|" & PageC & ".svg", "1|E-500|ワッシャ")
+        WriteSvg(Path.Combine(ill, PageC & ".svg"), "1")
+        WriteSvg(Path.Combine(Dir, "noimage.svg"), "NOIMAGE")
         Dim c As HotLinkConfiguration = Config()
         c.PLDefinitionXML = Path.Combine(Dir, "def.xml")
         c.PDFFolderList = {ill}
         c.TspanDivide = True
+        c.LostIllust = True
+        c.NoImageFileName = Path.Combine(Dir, "noimage.svg")
         UseDatabase(c, "TEST")
         c.UpdateINIFile()
 
@@ -75,6 +82,19 @@ Public Class CreatePagesTests
         Assert.True(File.Exists(Path.Combine(moved, "Error.txt")))
         Assert.Equal(1, Run.PageInfo.Select("PAGEID='" & Run.PageA & "'").Length)
         Assert.Equal(1, Run.LinkListInfo.Select("PNUM='A-100' AND LINKPAGEID='P999'").Length)
+    End Sub
+
+    <Fact>
+    Public Sub MissingIllustrationKeepsItsPlaceholderBeforeTheNextOne()
+        Assert.Contains("NOIMAGE", Run.Read(Run.PageC & "_1.svg"))
+        Assert.Contains("pushIllustParts('id1')", Run.Read(Run.PageC & "_2.svg"))
+    End Sub
+
+    <Fact>
+    Public Sub RangeOptionPadsTheShorterLowerBound()
+        Dim page As String = Run.Read(Run.PageA & ".xml")
+        Assert.Contains("<num_s>  5</num_s>", page)
+        Assert.Contains("<num_e>100</num_e>", page)
     End Sub
 
     <Fact>

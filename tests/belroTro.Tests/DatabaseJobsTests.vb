@@ -21,9 +21,13 @@ Public Class DatabaseJobsTests
         Dim index As String = Path.Combine(Run.Dir, "index"), book As String = Path.Combine(Run.Dir, "book")
         Directory.CreateDirectory(index)
         WriteLines(Path.Combine(index, "BOOK1.txt"), "BOOK1|部品ｶﾀﾛｸﾞ", Run.PageA, Run.PageB)
+        ' A second, empty SEARCHDEF makes the definition load give its -1 warning.
+        File.WriteAllText(Path.Combine(Run.Dir, "def_warn.xml"), Definition.Replace("</brideliaDefinition>", "<SEARCHDEF/></brideliaDefinition>"))
         Dim c As HotLinkConfiguration = Config()
         c.IndexFolder = index
         c.BookFolder = book
+        c.IndexAddFolder = ""
+        c.PLDefinitionXML = Path.Combine(Run.Dir, "def_warn.xml")
         c.UpdateINIFile()
         Dim f As New frmCreateIndex
         f.Show()
@@ -34,6 +38,36 @@ Public Class DatabaseJobsTests
         Assert.Contains(Run.PageA & "_1", xml)
         Assert.Contains("エンジン", xml)
         Assert.Contains(Run.PageB & ".svg", xml)
+        Dim backup As String = Directory.GetDirectories(index).Single
+        Assert.Contains(Res.AP_InvalidExtraDefinition, File.ReadAllText(Path.Combine(backup, "Error.txt"), Text.Encoding.Default))
+
+        ' A test run on the index folder that Execute emptied keeps Execute's backup.
+        Press(f.ButtonCheckIndex)
+        Assert.True(WaitFor(Function() Messages.Count > 1 AndAlso f.Enabled, 60))
+        Assert.True(File.Exists(Path.Combine(backup, "BOOK1.txt")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CreateIndexReportsAnAddedFileThatIsAlreadyThere()
+        UseRunSettings()
+        Dim index As String = Path.Combine(Run.Dir, "index2"), book As String = Path.Combine(Run.Dir, "book2"), added As String = Path.Combine(Run.Dir, "added")
+        For Each d As String In {index, book, added}
+            Directory.CreateDirectory(d)
+        Next
+        WriteLines(Path.Combine(index, "BOOK2.txt"), "BOOK2|部品ｶﾀﾛｸﾞ", Run.PageA)
+        File.WriteAllText(Path.Combine(added, "index.xml"), "")
+        Dim c As HotLinkConfiguration = Config()
+        c.IndexFolder = index
+        c.BookFolder = book
+        c.IndexAddFolder = added
+        c.PLDefinitionXML = Path.Combine(Run.Dir, "def.xml")
+        c.UpdateINIFile()
+        Dim f As New frmCreateIndex
+        f.Show()
+        Press(f.ButtonCreateIndexBook)
+        Assert.True(WaitFor(Function() Messages.Count > 0, 60))
+        Assert.Equal(Res.frmCreateIndex_006, Messages(0))
         f.Close()
     End Sub
 
@@ -78,6 +112,8 @@ Public Class MergeTests
         Next
         Dim page As String = NewPageId("PM")
         Execute("bridelia_OLD", "INSERT INTO PAGEINFO (PAGEID,PDATE,PDATA01) VALUES(@p0,@p1,@p2)", page, "2020/05/10 09:00:00", "旧ﾍﾟｰｼﾞ")
+        Dim own As String = NewPageId("PN")
+        Execute("bridelia_MERGE", "INSERT INTO PAGEINFO (PAGEID,PDATE,PDATA01) VALUES(@p0,@p1,@p2)", own, "2021/01/01 09:00:00", "現ﾍﾟｰｼﾞ")
 
         Dim f As New frmMargeDB
         f.Show()
@@ -94,6 +130,8 @@ Public Class MergeTests
         Dim merged As DataRow = rows.Select("PAGEID='" & page & "'").Single
         Assert.Equal("旧ﾍﾟｰｼﾞ", merged("PDATA01"))
         Assert.True(CDate(merged("PDATE")) < New Date(2020, 5, 10))
+        ' The merge target's own rows are not inserted a second time.
+        Assert.Single(rows.Select("PAGEID='" & own & "'"))
         f.Close()
     End Sub
 End Class

@@ -1,4 +1,5 @@
 Imports belroTro
+Imports Res = belroTro.My.Resources.Resources
 
 Public Class FolderBookTests
 
@@ -9,8 +10,9 @@ Public Class FolderBookTests
         Dim pages As String() = {NewPageId("F"), NewPageId("F"), NewPageId("F")}
         WriteLines(Path.Combine(dir, "index.txt"), {name & "|ﾌｫﾙﾀﾞﾌﾞｯｸ"}.Concat(pages).ToArray)
         For Each p As String In pages
-            WriteLines(Path.Combine(dir, p & ".txt"), p & "|ﾍﾟｰｼﾞ" & p & "|Page|" & p & ".svg", "1|A-100|ボルト")
+            WriteLines(Path.Combine(dir, p & ".txt"), p & "|ﾍﾟｰｼﾞ" & p & "|Page|" & p & ".svg|" & p & ".pdf", "1|A-100|ボルト")
             WriteSvg(Path.Combine(dir, p & ".svg"), "1")
+            File.WriteAllText(Path.Combine(dir, p & ".pdf"), "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
         Next
         WriteLines(Path.Combine(dir, pages(0) & "_LINKLIST.txt"), "LinkParts|A-100||" & name & "|" & pages(1) & "|1|1")
         WriteLines(Path.Combine(dir, "SEARCHLINKLIST.TXT"), "CAT|ENGINE", "S100|S199")
@@ -49,6 +51,7 @@ Public Class FolderBookTests
         Assert.Contains("<FR_SERIAL>S100</FR_SERIAL>", index)
         Assert.DoesNotContain("00:00:00", index)
         Assert.Contains("pushIllustParts", File.ReadAllText(Path.Combine(book, pages(0) & "_1.svg")))
+        Assert.True(File.Exists(Path.Combine(book, pages(0) & "_1.pdf")))
         Assert.True(File.Exists(Path.Combine(dir, "out", "BOOKB", "index.xml")))
     End Sub
 
@@ -65,6 +68,17 @@ Public Class FolderBookTests
         Next
         Assert.Equal(3, Query("SELECT * FROM WPAGEINFO").Rows.Count)
         Assert.Equal(0, Query("SELECT * FROM PAGEINFO WHERE PAGEID='" & pages(0) & "'").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub BookThatCannotBeWrittenIsReportedAsAnError()
+        Dim dir As String = NewWorkFolder()
+        MakeBook(dir, "BOOKE")
+        Directory.CreateDirectory(Path.Combine(dir, "out"))
+        ' A file stands where the book's output folder would go.
+        File.WriteAllText(Path.Combine(dir, "out", "BOOKE"), "")
+        Assert.StartsWith("ﾌｫﾙﾀﾞ単位ﾌﾞｯｸの作成処理が終了しましたが、", Publish(Path.Combine(dir, "BOOKE"), Path.Combine(dir, "out"), True))
+        Assert.Contains(Res.AP_Error, File.ReadAllText(Path.Combine(dir, "BOOKE", "Error.txt"), Text.Encoding.Default))
     End Sub
 
     <Fact>

@@ -18,7 +18,8 @@ Public Class HotLinkBooksRun
         For Each d As String In {Path.Combine(src, "TOC"), Path.Combine(src, "PL"), ill, books}
             Directory.CreateDirectory(d)
         Next
-        File.WriteAllText(Path.Combine(Dir, "def.xml"), Definition)
+        ' A second, empty SEARCHDEF makes the definition load give its -1 warning.
+        File.WriteAllText(Path.Combine(Dir, "def.xml"), Definition.Replace("</brideliaDefinition>", "<SEARCHDEF/></brideliaDefinition>"))
         ' Tree layout: a chapter row (short), then page group rows: part code, part titles, group ID, page number, titles.
         WriteLines(Path.Combine(src, "TOC", "index.txt"), "HB-01|HotLinkﾌﾞｯｸ", "C1|第1章|Chapter 1",
                    "|P1|部品群|Parts||" & PageA & "|1|ｴﾝｼﾞﾝ|Engine||||||", "|P1|部品群|Parts||" & PageB & "|2|燃料|Fuel")
@@ -73,6 +74,7 @@ Public Class HotLinkBooksTests
         Assert.True(File.Exists(Path.Combine(Run.Output, "HB-01", ".mod")))
         Assert.Contains("HB-02", Directory.GetDirectories(Run.Output).Select(Function(d) Path.GetFileName(d)))
         Assert.Contains("9", File.ReadAllLines(Path.Combine(Run.Output, "Error.txt"), Text.Encoding.Default).SkipWhile(Function(l) Not l.Contains(Res.modCreatePL_017)).ElementAt(1))
+        Assert.Contains(Res.AP_InvalidExtraDefinition, File.ReadAllText(Path.Combine(Run.Output, "Error.txt"), Text.Encoding.Default))
     End Sub
 
     <Fact>
@@ -98,6 +100,41 @@ Public Class HotLinkBooksTests
     <Fact>
     Public Sub ShortTocRowsKeepTheIndex()
         Assert.Contains("第1章", Run.Read("HB-01", "index.xml"))
+    End Sub
+
+    <Fact>
+    Public Sub ASecondPublishTakesOnlyItsOwnPartsLists()
+        Dim dir As String = NewWorkFolder()
+        Dim page As String = NewPageId("HS")
+        File.WriteAllText(Path.Combine(dir, "def.xml"), Definition)
+        For Each book As String In {"HS-01", "HS-02"}
+            Directory.CreateDirectory(Path.Combine(dir, book, "TOC"))
+            Directory.CreateDirectory(Path.Combine(dir, book, "PL"))
+            WriteLines(Path.Combine(dir, book, "TOC", "index.txt"), book & "|ﾌﾞｯｸ", "NOTHING", "|||" & page & "||ｴﾝｼﾞﾝ|Engine")
+        Next
+        ' Only the first book has a parts list.
+        WriteLines(Path.Combine(dir, "HS-01", "PL", page & ".txt"), page & "|ｴﾝｼﾞﾝ|Engine|" & page & ".svg", "1|A-100|ボルト")
+        WriteSvg(Path.Combine(dir, page & ".svg"), "1")
+        Dim c As HotLinkConfiguration = Config()
+        c.PLDefinitionXML = Path.Combine(dir, "def.xml")
+        c.IllustFolderList = {dir}
+        UseDatabase(c, "TEST")
+        c.UpdateINIFile()
+
+        Dim f As New frmCreateJALVOTECBooks
+        f.Show()
+        Directory.CreateDirectory(Path.Combine(dir, "books"))
+        f.TextBoxBookDir.Text = Path.Combine(dir, "books")
+        For Each book As String In {"HS-01", "HS-02"}
+            f.TextBoxSourceDir.Text = Path.Combine(dir, book)
+            Messages.Clear()
+            Press(f.ButtonPublishing)
+            Assert.True(WaitFor(Function() Messages.Count > 0 AndAlso f.Enabled, 60))
+            ' Output folders are named to the second.
+            Threading.Thread.Sleep(1100)
+        Next
+        f.Close()
+        Assert.Single(Directory.GetFiles(Path.Combine(dir, "books"), page & ".xml", SearchOption.AllDirectories))
     End Sub
 
     <Fact>

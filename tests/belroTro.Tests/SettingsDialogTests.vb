@@ -79,6 +79,16 @@ Public Class SettingsDialogTests
     End Sub
 
     <Fact>
+    Public Sub CancelOnAnEmptySettingsFileReportsABlankMargin()
+        Dim dialog As frmHotLinkSet = OpenDialog({"/data/a"})
+        File.WriteAllText(basPublisher.BrideliaINIFile, "")
+        dialog.TextBoxMargeRangeX.Text = ""
+        Press(dialog.ButtonCancel)
+        Assert.True(WaitFor(Function() Messages.Count > 0, 10))
+        Assert.StartsWith(Res.frmHotLink_005, Messages(0))
+    End Sub
+
+    <Fact>
     Public Sub EmptyMinimumLengthIsRefused()
         Dim dialog As frmHotLinkSet = OpenDialog({"/data/a"})
         dialog.TextBoxMINLength.Text = ""
