@@ -15,6 +15,21 @@ Public Class DatabaseJobsTests
         Messages.Clear()
     End Sub
 
+    ''' <summary>Sets the folders and definition, then runs Create Index's Execute until its first message.</summary>
+    Private Function ExecuteCreateIndex(index As String, book As String, added As String, definition As String) As frmCreateIndex
+        Dim c As HotLinkConfiguration = Config()
+        c.IndexFolder = index
+        c.BookFolder = book
+        c.IndexAddFolder = added
+        c.PLDefinitionXML = definition
+        c.UpdateINIFile()
+        Dim f As New frmCreateIndex
+        f.Show()
+        Press(f.ButtonCreateIndexBook)
+        Assert.True(WaitFor(Function() Messages.Count > 0, 60))
+        Return f
+    End Function
+
     <Fact>
     Public Sub CreateIndexReadsThePagesBackFromTheDatabase()
         UseRunSettings()
@@ -23,16 +38,7 @@ Public Class DatabaseJobsTests
         WriteLines(Path.Combine(index, "BOOK1.txt"), "BOOK1|部品ｶﾀﾛｸﾞ", Run.PageA, Run.PageB)
         ' A second, empty SEARCHDEF makes the definition load give its -1 warning.
         File.WriteAllText(Path.Combine(Run.Dir, "def_warn.xml"), Definition.Replace("</brideliaDefinition>", "<SEARCHDEF/></brideliaDefinition>"))
-        Dim c As HotLinkConfiguration = Config()
-        c.IndexFolder = index
-        c.BookFolder = book
-        c.IndexAddFolder = ""
-        c.PLDefinitionXML = Path.Combine(Run.Dir, "def_warn.xml")
-        c.UpdateINIFile()
-        Dim f As New frmCreateIndex
-        f.Show()
-        Press(f.ButtonCreateIndexBook)
-        Assert.True(WaitFor(Function() Messages.Count > 0, 60))
+        Dim f As frmCreateIndex = ExecuteCreateIndex(index, book, "", Path.Combine(Run.Dir, "def_warn.xml"))
         Assert.Equal(Res.frmCreateIndex_005, Messages(0))
         Dim xml As String = File.ReadAllText(Directory.GetFiles(book, "*.xml", SearchOption.AllDirectories).Single(Function(x) x.Contains("_Index")))
         Assert.Contains(Run.PageA & "_1", xml)
@@ -57,16 +63,7 @@ Public Class DatabaseJobsTests
         Next
         WriteLines(Path.Combine(index, "BOOK2.txt"), "BOOK2|部品ｶﾀﾛｸﾞ", Run.PageA)
         File.WriteAllText(Path.Combine(added, "index.xml"), "")
-        Dim c As HotLinkConfiguration = Config()
-        c.IndexFolder = index
-        c.BookFolder = book
-        c.IndexAddFolder = added
-        c.PLDefinitionXML = Path.Combine(Run.Dir, "def.xml")
-        c.UpdateINIFile()
-        Dim f As New frmCreateIndex
-        f.Show()
-        Press(f.ButtonCreateIndexBook)
-        Assert.True(WaitFor(Function() Messages.Count > 0, 60))
+        Dim f As frmCreateIndex = ExecuteCreateIndex(index, book, added, Path.Combine(Run.Dir, "def.xml"))
         Assert.Equal(Res.frmCreateIndex_006, Messages(0))
         f.Close()
     End Sub
